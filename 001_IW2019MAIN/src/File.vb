@@ -40,7 +40,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     Return "Delimited File"
   End Function
   Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-    Return iwoBase.CapabilitiesEnum.outp_File_Given
+    Return iwoBase.CapabilitiesEnum.TableAppend Or iwoBase.CapabilitiesEnum.TableDrop Or iwoBase.CapabilitiesEnum.RecordInsert
   End Function
   Friend Overrides Sub Dialog_ViewTable()
     ImportWizardSDK.Dialog_FileEditor(OutputFile)

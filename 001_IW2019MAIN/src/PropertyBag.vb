@@ -1,5 +1,6 @@
 <System.Runtime.InteropServices.ComVisible(False)>
 Partial Public Class iwiWhole : Inherits iwiBase
+    Friend m_Fields() As iwiWhole_Field
     Friend Overrides Function DesignItem_Init() As Boolean
 
         PropertyBag_Specs_Init()
@@ -159,6 +160,8 @@ End Class
 
 <System.Runtime.InteropServices.ComVisible(False)>
 Partial Public Class iwiXml : Inherits iwiBase
+    Friend m_Fields() As iwiXml_Field
+    <System.Xml.Serialization.XmlElement("RecordXmlPath")> Public m_RecordXmlPath As String = ""
     Friend Overrides Function DesignItem_Init() As Boolean
 
         PropertyBag_Specs_Init()
@@ -268,6 +271,7 @@ End Class
 
 <System.Runtime.InteropServices.ComVisible(False)>
 Partial Public Class iwiXml_Field : Inherits iwiBase_Field
+    <System.Xml.Serialization.XmlElement("XmlPath")> Public m_XmlPath As String
     Public Sub New()
         m_XmlPath = ""
     End Sub

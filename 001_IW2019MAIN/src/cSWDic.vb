@@ -3,7 +3,7 @@ Imports System.Text
 
 Class cSWDic
     Dim params(9) As Object
-    Dim hash As System.Collections.Hashtable
+    Friend hash As System.Collections.Hashtable
     Dim arr_size As Integer = 0
 
     Public Sub New()
@@ -79,6 +79,7 @@ Class cSWDic
             ' Placeholders are replaced by argument position. For example, "Row {0}" with args {5}
             ' gives "Row 5".
             str = str.Replace("{" & i & "}", params(i))
+            str = str.Replace("%" & (i + 1) & "%", param)
             i = i + 1
         Next
 

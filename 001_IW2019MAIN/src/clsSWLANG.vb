@@ -30,8 +30,9 @@
             m_AppPath = Application.StartupPath
         End If
 
-        ' Without the language file, m_uidic stays Nothing and Text returns tags unchanged.
+        ' Without the language file, Text uses the English table of SW_LangLoadDefault.
         m_Enabled = (System.IO.File.Exists(m_AppPath & "\langs\language.txt"))
+        m_uidic = New cSWDic() : SW_LangLoadDefault(m_uidic.hash)
         If Not m_Enabled Then Exit Sub
 
 

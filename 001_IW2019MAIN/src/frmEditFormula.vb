@@ -2,6 +2,7 @@ Imports System.Text.RegularExpressions
 
 Partial Friend Class frmEditFormula
     Inherits System.Windows.Forms.Form
+    Private m_Field As iwiBase_Field
 
     ''' <summary>
     ''' Formula evaluation is throttled. Edits only set m_recalc, and each tick, at most every 250

@@ -73,7 +73,7 @@ Friend Class frmImport
 		
 		ProgressBar1.Visible = False
 		
-		Call IR_Log_SetupDataGrid(txtMessages)
+		Call iwiBase_Import.IR_Log_SetupDataGrid(txtMessages)
 		
 		' This replaces the designer's 1 ms interval.
 		Timer1.Interval = TIMER_INTERVAL

@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 Partial Friend Class frmNew
     Inherits System.Windows.Forms.Form
+    Friend m_Import As iwiBase
 
     Private Const FILELOADBYTES As Integer = 8000
 

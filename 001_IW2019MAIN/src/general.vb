@@ -17,6 +17,10 @@ Public MustInherit Class iwoBaseDb : Inherits iwoBase
   Protected MustOverride Function NewDataAdapter(ByVal sql As String) As IDbDataAdapter
   Friend MustOverride ReadOnly Property ConnectString(Optional ByVal skipdb As Boolean = False) As String
   Protected MustOverride ReadOnly Property ConnectStringOK() As Boolean
+  ''' <summary>
+  ''' The column type for a new table, from the input field's data type.
+  ''' </summary>
+  Protected MustOverride Function FieldDataType(ByVal fld As iwiBase_Field) As String
 
   Friend Property DbSqlPrefixPostfix() As String
     Get

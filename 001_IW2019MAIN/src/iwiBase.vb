@@ -501,4 +501,88 @@ Partial Public MustInherit Class iwiBase
 #End Region
 
 #End Region
+
+#Region "Model settings and members the input types override"
+
+  Public Enum FieldNameCharsEnum
+    KeepSpecialChars
+    RemoveSpecialChars
+    ReplaceWithUnderscore
+    ReplaceWithSpace
+  End Enum
+
+  Public Enum FieldNameCaseEnum
+    KeepCase
+    LowerCase
+    UpperCase
+    ProperCase
+  End Enum
+
+  <System.Xml.Serialization.XmlElement("SourceFile")> Public m_SourceFile As String
+  <System.Xml.Serialization.XmlElement("Year2000Cutoff")> Public m_YY1900Cutoff As Integer
+  <System.Xml.Serialization.XmlElement("FirstCharOffset")> Public m_FirstCharOffset As Integer
+  <System.Xml.Serialization.XmlElement("LineLength")> Public m_LineLength As Integer
+  <System.Xml.Serialization.XmlElement("CodePage")> Public m_CodePage As String
+  <System.Xml.Serialization.XmlElement("NewLineDelimiter")> Public m_NewLineDelim_FR As String
+  Friend m_SkipNumLines As Integer
+  Friend m_IsDirty As Boolean
+  Friend m_FieldNameLine As Integer
+  Friend m_FieldNameChars As FieldNameCharsEnum
+  Friend m_FieldNameCase As FieldNameCaseEnum
+  Friend m_PropertyBag_Specs As Hashtable
+  Friend m_PropertyBag As PropertyBag
+  Friend m_MultiDir As clsMultiDir
+
+  ''' <summary>
+  ''' Fields and markers are saved through these, so the model file holds each item with its own
+  ''' type. A loaded list goes through Field_Add and Marker_Add, which store it in the typed array.
+  ''' </summary>
+  <System.Xml.Serialization.XmlArray("Fields"), System.Xml.Serialization.XmlArrayItem("Field")> _
+  Public Property Fields_io() As iwiBase_Field()
+    Get
+      Return Fields
+    End Get
+    Set(ByVal value As iwiBase_Field())
+      Fields = Nothing
+      If value Is Nothing Then Exit Property
+      For Each fld As iwiBase_Field In value
+        Field_Add(fld)
+      Next
+    End Set
+  End Property
+
+  <System.Xml.Serialization.XmlArray("Markers"), System.Xml.Serialization.XmlArrayItem("Marker")> _
+  Public Property Markers_io() As iwiBase_Marker()
+    Get
+      Return Markers
+    End Get
+    Set(ByVal value As iwiBase_Marker())
+      Markers = Nothing
+      If value Is Nothing Then Exit Property
+      For Each mrk As iwiBase_Marker In value
+        Marker_Add(mrk)
+      Next
+    End Set
+  End Property
+
+  Friend MustOverride Function DesignItem_Init() As Boolean Implements IiwDesignItem.Init
+  ''' <summary>
+  ''' Short code of the input type, used for the usage counters and error reports.
+  ''' </summary>
+  Friend MustOverride Function StatName() As String
+  Friend MustOverride Function CreateImportClass() As iwiBase_Import
+  Friend MustOverride Property Fields() As iwiBase_Field()
+  Friend MustOverride Sub Field_Delete(ByRef fld As iwiBase_Field)
+  Friend MustOverride Function Field_Add(ByRef fld As iwiBase_Field) As iwiBase_Field
+  Friend MustOverride Sub ShowDesignDialog(ByVal impwiz As ImportWizardSDK)
+  Friend MustOverride Property Markers() As iwiBase_Marker()
+  Friend MustOverride Sub Marker_Delete(ByRef arri As iwiBase_Marker)
+  Friend MustOverride Function Marker_Add(ByRef arri As iwiBase_Marker) As Integer
+
+  Friend Sub RaiseEventPropertyValueChanged(ByVal sender As IiwDesignItem) Implements IiwDesignItem.RaiseEventPropertyValueChanged
+    RaiseEvent PropertyValueChanged(sender)
+  End Sub
+
+#End Region
+
 End Class

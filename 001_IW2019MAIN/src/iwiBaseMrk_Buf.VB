@@ -1,5 +1,7 @@
 Partial Friend Class iwiBaseMrk_Buf
 
+    Friend m_iwi As iwiBase
+    Private m_DiscardMarkers() As iwiBase_Marker
     Private GetNextLine As GetNextLineDelegate
 	Private m_NumLines As Integer
 	Private m_NumFields As Integer

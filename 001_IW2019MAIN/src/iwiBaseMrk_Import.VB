@@ -2,6 +2,8 @@ Partial Friend Class iwiBaseMrk_Import
 	
 	Inherits iwiBase_Import
 	
+	Friend m_iwi As iwiBase
+	Private m_ImportMarkers() As ImpMarker_Type
 	Private m_Feeder As iwiBase_Feeder
 	Private export_RecordChanged As Boolean
 	
@@ -312,3 +314,16 @@ NextLine:
     End Function
     '*
 End Class
+
+''' <summary>
+''' A marker of the model during an import, with the fields it fills and, for a footer marker, the
+''' second reader that looks ahead for it.
+''' </summary>
+Friend Structure ImpMarker_Type
+	Dim Marker As iwiBase_Marker
+	Dim Fields() As iwiBase_Field
+	Dim FieldCount As Integer
+	Dim FooterFeeder As iwiBase_Feeder
+	Dim FooterLineNo As Integer
+	Dim StartRecordActive As Boolean
+End Structure

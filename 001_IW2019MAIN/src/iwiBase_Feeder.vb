@@ -1,6 +1,7 @@
 Friend MustInherit Class iwiBase_Feeder
 
     Friend m_Buf As iwiBaseMrk_Buf
+    Friend m_iwi As iwiBase
 
     Friend Delegate Sub iwiFeeder_ErrorMessageDelegate(ByVal msg As String)
     ''' <summary>
@@ -18,6 +19,13 @@ Friend MustInherit Class iwiBase_Feeder
     Friend MustOverride Sub CloseFile()
     Friend MustOverride Function Designer_FieldNames() As String()
     Friend MustOverride Function ProgressPercent() As Single
+
+    ''' <summary>
+    ''' The raw value of a field for the record whose marker matched at buffer line Line.
+    ''' </summary>
+    Friend Overridable Function GetFieldData(ByRef fld As iwiBase_Field, ByVal Line As Integer) As Object
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' The copy is shallow: the clone shares m_Buf and the error delegate with the original.

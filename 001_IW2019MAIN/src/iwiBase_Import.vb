@@ -1088,7 +1088,7 @@ Friend MustInherit Class iwiBase_Import
 
         ' DateSerial rolls over impossible days, so 30 Feb 2023 becomes 2 Mar 2023. A day that
         ' differs from pD means the input was not a real date.
-        If Not Day(T) = pD Then Return False
+        If Not DateAndTime.Day(T) = pD Then Return False
 
         dateIO = T
       Else

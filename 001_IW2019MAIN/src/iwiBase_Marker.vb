@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 
 <System.Runtime.InteropServices.ComVisible(False)>
+<System.Xml.Serialization.XmlInclude(GetType(iwiDelim_Marker)), System.Xml.Serialization.XmlInclude(GetType(iwiFixed_Marker))>
 Partial Public MustInherit Class iwiBase_Marker
   Implements IiwDesignItem
 
@@ -283,5 +284,41 @@ Partial Public MustInherit Class iwiBase_Marker
       End If
     End If
   End Sub
+
+#Region " Type, Settings and Match Tables " ' ----------------------------------------------------------- '
+  Public Enum MarkerTypeEnum
+    Record
+    Footer
+    Header
+    Discard
+    StartRecord
+  End Enum
+
+  Friend m_Type As MarkerTypeEnum
+  Friend m_MarkerStringLines() As String
+  Friend m_ColumnNumber As Integer
+  <System.Xml.Serialization.XmlElement("MarkerNo")> Public m_MarkerNo As Integer
+  <System.Xml.Serialization.XmlElement("LineOffset")> Public m_Line As Integer
+  Friend RegExpUsed As Boolean
+  Friend m_PropertyBag As PropertyBag
+
+  ''' <summary>
+  ''' Built by MatchInit, one row per marker line. Type: 0 pattern, 1 new line, 2 new page, 3 regex,
+  ''' 4 line number. i_ssPos and i_ssChr list the pattern's positions and characters, ended by 0.
+  ''' </summary>
+  Friend i_ssType() As Integer
+  Friend i_ssLineNo() As Integer
+  Friend i_ssLineNoRepeat() As Integer
+  Friend i_ssMinLen() As Integer
+  Friend i_ssLineCount As Integer
+  Friend i_ssPos(,) As Integer
+  Friend i_ssChr(,) As String
+  Friend i_ssRegExp() As System.Text.RegularExpressions.Regex
+
+  Friend MustOverride Function DesignItem_Init() As Boolean Implements IiwDesignItem.Init
+  Friend MustOverride Function DesignItem_TreeNodeCaption() As String Implements IiwDesignItem.TreeNodeCaption
+  Friend MustOverride Function DesignItem_PropertiesCaption() As String Implements IiwDesignItem.PropertiesCaption
+  Friend MustOverride ReadOnly Property DesignItem_PropertyBag As PropertyBag Implements IiwDesignItem.PropertyBag
+#End Region '--------------------------------------------------------------------------------------------- '
 
 End Class

@@ -1,5 +1,8 @@
 Partial Friend Class iwiBase_ctlModel
     Inherits System.Windows.Forms.UserControl
+    Private m_iwi As iwiBase
+    Friend ActiveField As iwiBase_Field
+    Friend ActiveMarker As iwiBase_Marker
 
     Friend Event aaPropertyValueChanged(ByVal sender As IiwDesignItem)
     Friend Event NodeDragDrop(ByVal sourceNode As System.Windows.Forms.TreeNode, ByVal targetNode As System.Windows.Forms.TreeNode, ByVal deltaindex As Integer, ByRef AllowDrop As Boolean)

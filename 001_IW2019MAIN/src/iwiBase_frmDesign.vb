@@ -1,4 +1,5 @@
 Friend Class iwiBase_frmDesign
+    Private m_iwi As iwiHtml
 
     Private m_impwiz As ImportWizardSDK
 

@@ -13,9 +13,9 @@ Public Class iwiDelim
   ''' Both are kept in friendly form; Delimiter() and TextQualifier() return them converted by
   ''' unfriendly_Delim.
   ''' </summary>
-  Friend m_Delimiter_FR As String = "{COMMA}"
-  Friend m_TextQualifier_FR As String = """"
-  Friend m_AllowMultiline As Boolean = True
+  <System.Xml.Serialization.XmlElement("Delimiter")> Public m_Delimiter_FR As String = "{COMMA}"
+  <System.Xml.Serialization.XmlElement("TextQualifier")> Public m_TextQualifier_FR As String = """"
+  <System.Xml.Serialization.XmlElement("AllowMultiline")> Public m_AllowMultiline As Boolean = True
 
 #Region " Design Item Implementation " ' ------------------------------------------------------------------ '
   Friend Overrides Function DesignItem_Init() As Boolean

@@ -5,6 +5,7 @@ Partial Friend Class iwiDelim_Feeder
 	Inherits iwiBase_Feeder
 	
 	Friend m_iwFile As iwFile
+	Private m_iwiDelim As iwiDelim
 	Private m_delim As String ' Multi-Byte Char Delimiter
 	Private m_textqual As String ' Multi-Byte Char Text Qualifier (typically "" = none, or " = quote")
 	
@@ -75,7 +76,7 @@ Partial Friend Class iwiDelim_Feeder
 		m_Buf = Nothing
 	End Sub
 	
-	Friend Function GetFieldData(ByRef fld As iwiBase_Field, ByVal Line As Integer) As Object
+	Friend Overrides Function GetFieldData(ByRef fld As iwiBase_Field, ByVal Line As Integer) As Object
 		Return m_Buf.GetField(Line + fld.m_Line, fld.m_ColumnNumber)
 	End Function
 	

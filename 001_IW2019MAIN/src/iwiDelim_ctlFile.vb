@@ -1,5 +1,6 @@
 Partial Friend Class iwiDelim_ctlFile
     Inherits System.Windows.Forms.UserControl
+    Private m_iwi As iwiBase
 
     Friend Event aaDataTableLoaded(ByRef dt As DataTable)
 
@@ -266,7 +267,7 @@ Partial Friend Class iwiDelim_ctlFile
         ' the other.
         e.BackBrush = m_BrushNoMatch
         If m_Buf IsNot Nothing Then
-            If m_Buf.get_Design_Discarded(thisRow) Then
+            If m_Buf.Design_Discarded(thisRow) Then
                 e.BackBrush = m_BrushDiscard
                 ' A discarded line stays grey unless the active marker is a Discard marker, so
                 ' that marker's own matches still show over it.
@@ -292,7 +293,7 @@ Partial Friend Class iwiDelim_ctlFile
                     ' fieldLine = 2, row 10, and row 9 discarded, rows 8 and 7 are counted and row
                     ' 7 is tested. A negative fieldLine walks forward instead.
                     Do While prow >= 0 And prow <= 100000
-                        If Not m_Buf.get_Design_Discarded(prow) Then
+                        If Not m_Buf.Design_Discarded(prow) Then
                             j = j + s
                             If j = fieldLine Then Exit Do
                         End If

@@ -1,4 +1,5 @@
 Partial Friend Class iwiDelim_frmDesign
+    Private m_iwi As iwiDelim
     Dim m_impwiz As ImportWizardSDK
 
     ''' <summary>

@@ -4,6 +4,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Friend Class iwiExcel_frmDesign
 	Inherits System.Windows.Forms.Form
+	Private m_iwi As iwiExcel
 	
 	'-----------------------------------------------------------------------
 	' standard stuff

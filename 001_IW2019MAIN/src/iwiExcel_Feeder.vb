@@ -2,6 +2,7 @@ Friend Class iwiExcel_Feeder
     Inherits iwiBase_Feeder
 
     Const CHUNK_CELL_COUNT As Integer = 20000
+    Private m_iwiExcel As iwiExcel
 
     Dim m_wb As Microsoft.Office.Interop.Excel.Workbook
     Dim m_sh As Microsoft.Office.Interop.Excel.Worksheet

@@ -1,5 +1,6 @@
 Friend Class iwiFixed_frmDesign
     Inherits System.Windows.Forms.Form
+    Private m_iwi As iwiFixed
 
     Private m_impwiz As ImportWizardSDK
     Private m_SourceFile As String

@@ -36,10 +36,10 @@
 
     End Function
 
-    Friend m_ChineseChars As Boolean = False
-    Friend m_PdfEnabled As Boolean = False
-    Friend m_PdfLineSpacing As Single = 0.0!
-    Friend m_PdfCharSpacing As Single = 3.0!
+    <System.Xml.Serialization.XmlElement("ChineseChars")> Public m_ChineseChars As Boolean = False
+    <System.Xml.Serialization.XmlElement("PdfEnabled")> Public m_PdfEnabled As Boolean = False
+    <System.Xml.Serialization.XmlElement("PdfLineSpacing")> Public m_PdfLineSpacing As Single = 0.0!
+    <System.Xml.Serialization.XmlElement("PdfCharSpacing")> Public m_PdfCharSpacing As Single = 3.0!
     ''' <summary>
     ''' After the local tags are handled, the base handler runs for every tag, including the ones
     ''' set here.

@@ -58,10 +58,10 @@ Public Class iwiFixed_Field
     Friend m_Length As Integer = 1
 
     ' Multiline Property.
-    Friend m_MultiLineEnd_FR As String = ""
-    Friend m_MultilineTrim As Boolean = True
-    Friend m_MultilineClip As Boolean = True
-    Friend m_MultilineLineBreak_FR As String = ""
+    <System.Xml.Serialization.XmlElement("MultiLineEnd")> Public m_MultiLineEnd_FR As String = ""
+    <System.Xml.Serialization.XmlElement("MultilineTrim")> Public m_MultilineTrim As Boolean = True
+    <System.Xml.Serialization.XmlElement("MultilineClip")> Public m_MultilineClip As Boolean = True
+    <System.Xml.Serialization.XmlElement("MultilineLineBreak")> Public m_MultilineLineBreak_FR As String = ""
 
     Friend i_MultiLineType As Integer
 

@@ -3,6 +3,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 <System.Runtime.InteropServices.ComVisible(False)> _
 Partial Friend Class iwiFixed_ctlFile
     Inherits System.Windows.Forms.UserControl
+    Private m_iwi As iwiFixed
 
     ''' <summary>
     ''' Raised on right-click with the absolute 0-based line under the cursor.

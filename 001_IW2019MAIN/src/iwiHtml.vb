@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 Public Class iwiHtml
     Inherits iwiBase
 
-    Friend m_HTMLTableNo As String
+    <System.Xml.Serialization.XmlElement("HTMLTableNo")> Public m_HTMLTableNo As String
     Friend m_Fields() As iwiHtml_Field
     Friend m_Markers() As iwiDelim_Marker
 
@@ -238,8 +238,7 @@ Public Class iwiHtml
         End Sub
 
         ''' <summary>
-        ''' Strip Tags defaults to on. Being Friend, this field is not written by XmlSerializer,
-        ''' unlike the tagged public properties.
+        ''' Strip Tags defaults to on.
         ''' </summary>
-        Friend m_StripTags As Boolean = True
+        <System.Xml.Serialization.XmlElement("StripTags")> Public m_StripTags As Boolean = True
     End Class

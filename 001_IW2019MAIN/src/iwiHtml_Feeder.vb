@@ -4,6 +4,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Friend Class iwiHtml_Feeder
 	Inherits iwiBase_Feeder
+	Private m_iwiHtml As iwiHtml
 
 	''' <summary>
 	''' Sets how a nested table inside a row goes into the row text: Exclude drops it, Design puts a

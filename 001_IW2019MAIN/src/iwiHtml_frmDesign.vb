@@ -1,4 +1,5 @@
 Partial Friend Class iwiHtml_frmDesign : Inherits System.Windows.Forms.Form
+    Private m_iwi As iwiHtml
 
     Private m_impwiz As ImportWizardSDK
     Private m_dontupdate As Boolean

@@ -1,5 +1,6 @@
 Friend Class iwiWhole_Import
     Inherits IW2019MAIN.iwiBase_Import
+    Private m_iwiWhole As iwiWhole
 
 #Region " Whole File - Import methods "
     ''' <summary>

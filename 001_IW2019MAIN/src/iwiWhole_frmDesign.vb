@@ -1,4 +1,5 @@
 Friend Class iwiWhole_frmDesign
+    Private m_iwi As iwiWhole
     Private m_impwiz As ImportWizardSDK
     Private m_NoUpdates As Boolean
     Private m_FileListEmpty As Boolean

@@ -2,6 +2,7 @@ Imports System.Xml
 Partial Friend Class iwiXml_Import
     Inherits iwiBase_Import
 
+    Private m_iwiXml As iwiXml
     Private m_XmlReader As XmlTextReader
     Private m_path As String
     Private m_XmlPathHash As Hashtable

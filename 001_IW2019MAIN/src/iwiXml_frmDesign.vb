@@ -4,6 +4,7 @@ Imports System.Xml
 ''' builds the import fields from the node the user selects.
 ''' </summary>
 Friend Class iwiXml_frmDesign
+    Private m_iwi As iwiXml
 
     Private m_impwiz As ImportWizardSDK
     Private m_SourceFile As String

@@ -65,7 +65,7 @@ Inherits iwoAccessBase
     End Function
     
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-        Return iwoBase.CapabilitiesEnum.DataExport Or iwoBase.CapabilitiesEnum.ChooseField Or iwoBase.CapabilitiesEnum.Resume Or iwoBase.CapabilitiesEnum.ViewTable
+        Return iwoBase.CapabilitiesEnum.TableAppend Or iwoBase.CapabilitiesEnum.TableEmpty Or iwoBase.CapabilitiesEnum.TableDrop Or iwoBase.CapabilitiesEnum.RecordInsert Or iwoBase.CapabilitiesEnum.RecordUpdate
     End Function
     
     Friend Overrides Sub Dialog_ViewTable()

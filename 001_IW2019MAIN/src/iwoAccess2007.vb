@@ -95,10 +95,10 @@ Partial Friend Class iwoAccess2007
 
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
         Return _
-            iwoBase.CapabilitiesEnum.[ReadOnly] Or _
-            iwoBase.CapabilitiesEnum.ReadWrite Or _
-            iwoBase.CapabilitiesEnum.Delimited Or _
-            iwoBase.CapabilitiesEnum.ReadExcelSheetName
+            iwoBase.CapabilitiesEnum.TableAppend Or _
+            iwoBase.CapabilitiesEnum.TableEmpty Or _
+            iwoBase.CapabilitiesEnum.TableDrop Or _
+            iwoBase.CapabilitiesEnum.RecordInsert Or iwoBase.CapabilitiesEnum.RecordUpdate
     End Function
 
     Friend Overrides Sub Dialog_ViewTable()

@@ -29,7 +29,7 @@ Imports MySql.Data.MySqlClient
     m_ConnectStringPost = ""
   End Sub
   Friend Overrides Function Capabilities() As CapabilitiesEnum
-    Return CapabilitiesEnum.All
+    Return CapabilitiesEnum.TableAppend Or CapabilitiesEnum.TableEmpty Or CapabilitiesEnum.TableDrop Or CapabilitiesEnum.RecordInsert Or CapabilitiesEnum.RecordUpdate
   End Function
 
   ''' <summary>

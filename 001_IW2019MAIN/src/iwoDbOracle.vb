@@ -36,7 +36,7 @@ Public Class iwoDbOracle : Inherits iwoBaseDb
 		m_ConnectString = ""
 	End Sub
 	Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-		Return Input Or Output Or OutputCreateNew Or OutputExistingClear
+		Return TableAppend Or TableEmpty Or CapabilitiesEnum.TableDrop Or CapabilitiesEnum.RecordInsert Or CapabilitiesEnum.RecordUpdate
 	End Function
 
 	''' <summary>

@@ -69,11 +69,11 @@ Public Class iwoDbSql : Inherits iwoBaseDb
 
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
         ' Summing the flags gives their combination only while each flag is a distinct single bit.
-        Return iwoBase.CapabilitiesEnum.TableCreate _
+        Return iwoBase.CapabilitiesEnum.TableAppend _
             + iwoBase.CapabilitiesEnum.TableDrop _
             + iwoBase.CapabilitiesEnum.RecordInsert _
-            + iwoBase.CapabilitiesEnum.PreImportSQL _
-            + iwoBase.CapabilitiesEnum.PostImportSQL
+            + iwoBase.CapabilitiesEnum.TableEmpty _
+            + iwoBase.CapabilitiesEnum.RecordUpdate
     End Function
 
     ''' <summary>

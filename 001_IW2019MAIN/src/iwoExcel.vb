@@ -24,7 +24,7 @@ Imports Microsoft.Office.Interop
 		ToString = "Excel Spreadsheet"
 	End Function
 	Friend Overrides Function Capabilities() As CapabilitiesEnum
-		Capabilities = CapabilitiesEnum.CapRelease7 + CapabilitiesEnum.CapUpdate + CapabilitiesEnum.CapDelete + CapabilitiesEnum.CapCreate + CapabilitiesEnum.CapInsert
+		Capabilities = CapabilitiesEnum.TableAppend + CapabilitiesEnum.RecordUpdate + CapabilitiesEnum.TableDrop + CapabilitiesEnum.RecordInsert
 	End Function
 	Friend Overrides Sub SetDefaults(ByVal name As String)
         m_TableName = "A1"

@@ -22,7 +22,7 @@ Public Class iwoExcel2007 : Inherits iwoBase
     End Function
 
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-        Return iwoBase.CapabilitiesEnum.TableCreate _
+        Return iwoBase.CapabilitiesEnum.TableDrop _
             + iwoBase.CapabilitiesEnum.RecordInsert
     End Function
 

@@ -47,7 +47,7 @@ Imports System
     End Property
 
     Friend Overrides Function Capabilities() As CapabilitiesEnum
-        Return CapabilitiesEnum.Output + CapabilitiesEnum.NotCreateAsTable
+        Return CapabilitiesEnum.TableDrop + CapabilitiesEnum.RecordInsert
     End Function
 
     Friend Overrides Sub Dialog_ViewTable()

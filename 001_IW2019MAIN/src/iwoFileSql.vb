@@ -70,7 +70,7 @@ Imports Microsoft.VisualBasic.Compatibility
 	End Function
 
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-        Capabilities = CapabilitiesEnum.CapCreate Or CapabilitiesEnum.CapAppend
+        Capabilities = CapabilitiesEnum.TableDrop Or CapabilitiesEnum.TableAppend Or CapabilitiesEnum.RecordInsert Or CapabilitiesEnum.RecordUpdate
     End Function
 	
 	Friend Overrides Sub Dialog_ViewTable()

@@ -41,7 +41,7 @@ Public Class iwoFileXml
     End Function
 
     Friend Overrides Function Capabilities() As CapabilitiesEnum
-        Return CapabilitiesEnum.Mask_IsFile Or CapabilitiesEnum.Mask_FileOutput
+        Return CapabilitiesEnum.TableDrop Or CapabilitiesEnum.RecordInsert
     End Function
 
     ''' <summary>
@@ -54,7 +54,7 @@ Public Class iwoFileXml
     End Property
 
     Friend Overrides Sub Dialog_ViewTable()
-        Dialog_FileEditor(OutputFile)
+        ImportWizardSDK.Dialog_FileEditor(OutputFile)
     End Sub
 
     Friend Overrides Sub SetDefaults(ByVal name As String)

@@ -163,7 +163,7 @@ namespace ox {
       }
       attrs2.Add(new OpenXmlAttribute("r", null, CellRef(r, c))); 
 
-      if(s != xl_Style.General) {
+      if(s != xl_Style.Normal) {
         attrs2.Add(new OpenXmlAttribute("s", null, ((int)s).ToString()));
       }
 
