@@ -18,6 +18,7 @@ Friend Module basMain
       IW_MsgBx(errstr)
       Return 2
     End If
+    SW_ClientType = SW_ClientTypeEnum.Standalone
     Dim impwiz As New ImportWizardSDK
     If fn IsNot Nothing Then
       errstr = impwiz.Model_Open_errstr(fn)
