@@ -140,8 +140,10 @@ Public Class iwModel
   ''' </summary>
   Friend Function ModelSave(ByVal fn As String) As Boolean
     Try
-      Using fs As New FileStream(fn, FileMode.Create, FileAccess.Write)
-        Call New XmlSerializer(GetType(iwModel)).Serialize(fs, Me)
+      ' Line breaks are written as character references, so multi-line markers and formulas keep
+      ' their CR LF when read back.
+      Using w As Xml.XmlWriter = Xml.XmlWriter.Create(fn, New Xml.XmlWriterSettings With {.Indent = True, .NewLineHandling = Xml.NewLineHandling.Entitize})
+        Call New XmlSerializer(GetType(iwModel)).Serialize(w, Me)
       End Using
       ModelFile = fn
       Return True

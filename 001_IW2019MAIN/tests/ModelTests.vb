@@ -1,0 +1,96 @@
+Imports System.Xml.Serialization
+
+''' <summary>
+''' The model file: every input and output type, with fields, markers and settings, is written by
+''' ModelSave and read back by ModelOpen.
+''' </summary>
+Public Class ModelTests
+
+  Private Shared Function NewModel(input As iwiBase, output As iwoBase) As iwModel
+    Dim m As New iwModel
+    m.Input = input
+    m.Output = output
+    m.ModelDescription = "desc"
+    m.m_LogFile = "x.log"
+    m.m_Where = "Amount > 2"
+    m.m_IgnoreConvWarnings = True
+    m.m_OnImportFileOk = iwModel.OnImportAction_Enum.MoveFile
+    m.m_OnImportFileOkArg = "done"
+    m.m_OnImportFailExecute = "echo fail"
+    input.m_SourceFile = "C:\in\*.csv"
+    input.m_CodePage = "1252 ANSI - Western European"
+    Dim fld As iwiBase_Field = Nothing
+    input.Field_Add(fld)
+    fld.Name = "Amount"
+    fld.m_ConvType = iwiBase_Field.ConvTypeEnum.Numeric
+    fld.m_ConvNumberFractionMark = ","
+    fld.m_Formula = "[Amount] * 2"
+    fld.m_UpdateKey = True
+    fld.ColumnNumber = 3
+    fld.m_Line = 1
+    Return m
+  End Function
+
+  Private Shared Function RoundTrip(m As iwModel) As iwModel
+    Dim fn As String = Path.GetTempFileName()
+    Try
+      Assert.True(m.ModelSave(fn))
+      Return iwModel.ModelOpen(fn)
+    Finally
+      File.Delete(fn)
+    End Try
+  End Function
+
+  <Fact>
+  Public Sub EveryInputAndOutputTypeRoundTrips()
+    Dim inputs() As iwiBase = {New iwiDelim, New iwiFixed, New iwiExcel, New iwiHtml, New iwiXml, New iwiWhole}
+    Dim outputs() As iwoBase = iwoBase.GetOutputs()
+    For i As Integer = 0 To Math.Max(inputs.Length, outputs.Length) - 1
+      Dim input As iwiBase = inputs(i Mod inputs.Length)
+      Dim output As iwoBase = outputs(i Mod outputs.Length)
+      output.SetDefaults("Sales")
+      output.TableAction = iwoBase.iwTableActionEnum.Drop
+      Dim m As iwModel = NewModel(input, output)
+      If TypeOf input Is iwiDelim OrElse TypeOf input Is iwiFixed Then
+        Dim mrk As iwiBase_Marker = Nothing
+        input.Marker_Add(mrk)
+        mrk.m_MarkerNo = 2
+        mrk.MarkerString = "##-##" & vbCrLf & "<NEW LINE>"
+        mrk.Type_FR = "Header"
+      End If
+      Dim back As iwModel = RoundTrip(m)
+      Dim what As String = input.GetType.Name & "/" & output.GetType.Name
+      Assert.True(back.Input.GetType Is input.GetType, what)
+      Assert.True(back.Output.GetType Is output.GetType, what)
+      Assert.Equal(Xml(m), Xml(back))
+      Assert.Equal("Amount", back.Input.Fields(0).Name)
+      Assert.Equal(iwiBase_Field.ConvTypeEnum.Numeric, back.Input.Fields(0).m_ConvType)
+      Assert.Equal(iwModel.OnImportAction_Enum.MoveFile, back.m_OnImportFileOk)
+      Assert.Equal("Amount > 2", back.m_Where)
+      Assert.Equal(output.TableAction, back.Output.TableAction)
+    Next
+  End Sub
+
+  Private Shared Function Xml(m As iwModel) As String
+    Dim sw As New StringWriter
+    Call New XmlSerializer(GetType(iwModel)).Serialize(sw, m)
+    Return sw.ToString
+  End Function
+
+  <Fact>
+  Public Sub WrongOpenPasswordRefusesTheModel()
+    Dim m As iwModel = NewModel(New iwiDelim, New iwoFileDelim)
+    m.m_PasswordOpen = "secret"
+    Dim fn As String = Path.GetTempFileName()
+    Try
+      m.ModelSave(fn)
+      IW_Quiet = True
+      Assert.Null(iwModel.ModelOpen(fn, "wrong"))
+      Assert.NotNull(iwModel.ModelOpen(fn, "secret"))
+    Finally
+      IW_Quiet = False
+      File.Delete(fn)
+    End Try
+  End Sub
+
+End Class
