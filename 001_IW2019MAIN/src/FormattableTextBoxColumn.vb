@@ -58,7 +58,7 @@ Friend Class FormattableTextBoxColumn
             ts.GridColumnStyles.Add(col)
         Next
 
-        grid.DataSource = Nothing
+        ' The grid stays bound while its style is replaced: unbinding first leaves Mono's grid empty.
         grid.TableStyles.Clear()
         grid.TableStyles.Add(ts)
         grid.DataSource = table

@@ -967,7 +967,7 @@ Done:
     <DispId(1027)> _
     Public Sub Dialog_PasswordChange()
         Try
-            frmPasswordChange.Dialog(Nothing)
+            frmPasswordChange.Dialog(Me)
         Catch ex As Exception
         End Try
     End Sub

@@ -63,9 +63,10 @@ Module basODBC
         Dim s As New FixedLengthString(32000)
         Dim len_out As Short
         SQLGetInstalledDrivers(s.Value, 32000, len_out)
-        ' Keeps the first len_out - 2 characters and splits on null. Example: len_out 7 over "A" &
-        ' vbNullChar & "B" & vbNullChar & vbNullChar gives {"A", "B"}.
-        Return Split(Left(s.Value, len_out - 2), vbNullChar)
+        ' Keeps the first len_out characters without the closing nulls and splits on null; unixODBC
+        ' counts no closing null. Example: len_out 4 or 5 over "A" & vbNullChar & "B" & vbNullChar &
+        ' vbNullChar gives {"A", "B"}.
+        Return Split(Left(s.Value, len_out).TrimEnd(vbNullChar), vbNullChar)
     End Function
 
 #End Region

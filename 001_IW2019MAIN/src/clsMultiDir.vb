@@ -12,7 +12,8 @@ Friend Class clsMultiDir
 
   ''' <summary>
   ''' With a source it lists the files and returns the first; with "" it returns the next. Returns
-  ''' "" when there are no more. A mask lists the matching files of its folder in name order; a
+  ''' "" when there are no more. A mask lists the matching files of its folder in name order, and
+  ''' with "-r " in front (as the whole-file dialog's help says) those of its subfolders too; a
   ''' plain name is listed as it is, so a missing file is still reported by the import.
   ''' </summary>
   Friend Function MultiDir(ByVal source As String) As String
@@ -22,13 +23,16 @@ Friend Class clsMultiDir
       For Each item As String In Split(Replace(source, vbCrLf, vbLf), vbLf)
         item = Trim(item)
         If item = "" Then Continue For
+        Dim recurse As Boolean = LCase(Left(item, 3)) = "-r "
+        If recurse Then item = Trim(Mid(item, 4))
         If item.IndexOfAny(New Char() {"*"c, "?"c}) >= 0 Then
           Dim p As Integer = Math.Max(item.LastIndexOf("\"c), item.LastIndexOf("/"c))
           Dim dir As String = IIf(p >= 0, item.Substring(0, p + 1), "")
           Dim found As New List(Of String)
           Try
-            For Each f As String In Directory.GetFiles(IIf(dir = "", ".", dir), item.Substring(p + 1))
-              found.Add(dir & Path.GetFileName(f))
+            Dim root As String = IIf(dir = "", "." & Path.DirectorySeparatorChar, dir)
+            For Each f As String In Directory.GetFiles(root, item.Substring(p + 1), IIf(recurse, SearchOption.AllDirectories, SearchOption.TopDirectoryOnly))
+              found.Add(dir & IIf(recurse, f.Substring(root.Length), Path.GetFileName(f)))
             Next
           Catch ex As Exception
           End Try

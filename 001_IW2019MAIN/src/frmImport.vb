@@ -93,9 +93,10 @@ Friend Class frmImport
 	
 	''' <summary>
 	''' Activated fires again whenever the form regains focus, including during DoEvents in the
-	''' import loop. The flag makes the import start only once.
+	''' import loop; without a window manager (Mono on a bare X display) it may never fire, so Shown
+	''' starts it too. The flag makes the import start only once.
 	''' </summary>
-	Private Sub frmImportProgress_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
+	Private Sub frmImportProgress_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated, Me.Shown
 		
 		On Error Resume Next
 		

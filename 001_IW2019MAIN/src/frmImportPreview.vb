@@ -119,7 +119,7 @@ Friend Class frmImportPreview
             .AllowUserToAddRows = False
             .AllowUserToDeleteRows = False
             .ReadOnly = True
-            .RowTemplate.Height = 16
+            .RowTemplate.Height = 18
             ' Column 0 holds the row number and columns 1..n hold the fields; dt uses the same
             ' layout, so column indexes map one to one.
             .ColumnCount = m_Import.DataFields.Length + 1
@@ -303,13 +303,11 @@ Friend Class frmImportPreview
             If Not m_Import Is Nothing AndAlso Not m_Import.m_Messages Is Nothing AndAlso Not Me.m_dt_messages Is Nothing Then
                 Sourcerowlastmax = m_Import.m_Messages.Rows.Count 'Just do the added rows
                 Destrowlastmax = m_dt_messages.Rows.Count 'Just do the added rows
-                m_dt_messages.BeginLoadData()
                 ' Only rows beyond the copy's count are imported, so the source table is assumed
                 ' to be append-only.
                 For Rowno = Destrowlastmax To Sourcerowlastmax - 1
                     m_dt_messages.ImportRow(m_Import.m_Messages.Rows(Rowno))
                 Next
-                m_dt_messages.EndLoadData()
             End If
 
         Catch ex As Exception

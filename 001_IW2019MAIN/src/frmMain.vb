@@ -385,7 +385,7 @@ Friend Class frmMain
         If impwiz.Model_IsLoaded Then
             Me.Show()
             ' The form is shown first so the import dialog has a visible owner.
-            ShowGo = Me.Import()
+            ShowGo = impwiz.Import_ShowDialog(Me, True)
             Me.Close()
 
         Else

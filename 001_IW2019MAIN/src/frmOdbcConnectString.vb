@@ -378,7 +378,7 @@ Partial Friend Class frmOdbcConnectString
 		
 		' Restores the neutral system background after the yellow, green or red set by the test.
 		' It runs after every edit, so an earlier result is never shown against a changed string.
-		txtConnectStatus.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+		txtConnectStatus.BackColor = System.Drawing.SystemColors.Control
 		txtConnectStatus.Text = "Connection Status: Unknown, press 'Test Connection' button to test."
 	End Sub
 	

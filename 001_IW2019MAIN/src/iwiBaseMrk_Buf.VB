@@ -19,7 +19,7 @@ Partial Friend Class iwiBaseMrk_Buf
 	Private m_DiscardLineOut As Integer
 	
 	Private Structure DiscardLinesType
-		Dim Buf() As String
+		Dim Buf() As Object
 	End Structure
 	
 	Private Structure BufferItem
@@ -255,7 +255,8 @@ continue_do:
 							With m_Buf(I)
                                 If Not .Data Is Nothing Then
                                     If mark.MatchString(CStr(.Data(mark.m_ColumnNumber)), 0) Then
-                                        .Design_Discarded = True
+                                        ' The line at the marker's offset from the match is the one discarded.
+                                        m_Buf(I + mark.m_Line).Design_Discarded = True
                                     End If
                                 End If
                             End With

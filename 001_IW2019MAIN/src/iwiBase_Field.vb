@@ -199,8 +199,16 @@ Public MustInherit Class iwiBase_Field
     Spec_Add("Delimiter", "propDelimiter", GetType(String), "{COMMA}").Combo_Setup("{COMMA}", "{TAB}", "{SPACE}", ";", ":", "|")
     Spec_Add("DelimTextQual", "propDelimTextQual", GetType(String), """").Combo_Setup("""", "'", "{NONE}")
     Spec_Add("FormulaName", "propFormulaName", GetType(String), "")
-    Spec_Add("Formula", "propFormula", GetType(String), "").Editor_Setup()
+    AddHandler Spec_Add("Formula", "propFormula", GetType(String), "").Editor_Setup().Editor_EditValueEvent, AddressOf Formula_EditValue
     Spec_Add("FormulaEval", "propFormulaEval", GetType(String), "OnLoadLast").Combo_Setup([Enum].GetNames(GetType(FormulaEvalEnum)))
+  End Sub
+
+  ''' <summary>
+  ''' The "..." of Formula opens the formula editor; OK there stores the edited formula.
+  ''' </summary>
+  Private Sub Formula_EditValue(ByVal ps As PropertySpec, ByRef value As Object)
+    Dim s As String = CStr(value)
+    If frmEditFormula.DialogFormula(m_impwiz, Me, s) Then value = s
   End Sub
 
   Private Function Spec_Add(ByVal tag As String, ByVal textTag As String, ByVal type As Type, ByVal defaultValue As Object) As PropertySpec
@@ -226,7 +234,7 @@ Public MustInherit Class iwiBase_Field
     Select Case m_ConvType
       Case ConvTypeEnum.Text : ps.Combo_Setup("Trim", "No Trim")
       Case ConvTypeEnum.Numeric : ps.Combo_Setup(".", ",")
-      Case ConvTypeEnum.Date : ps.Combo_Setup("", "M/D/Y", "D/M/Y", "Y/M/D", "M/D/Y H:N:S", "D/M/Y H:N:S", "Y/M/D H:N:S", "YYYYMMDD", "DDMMYYYY", "MMDDYYYY", "YYMMDD")
+      Case ConvTypeEnum.Date : ps.Combo_Setup("", "MDY", "DMY", "YMD", "MDYHNS", "DMYHNS", "YMDHNS", "YYYYMMDD", "DDMMYYYY", "MMDDYYYY", "YYMMDD")
       Case ConvTypeEnum.Variable : ps.Combo_Setup([Enum].GetNames(GetType(ConvVariableEnum)))
       Case Else : ps.Combo_Setup(Nothing)
     End Select
@@ -338,11 +346,11 @@ Public MustInherit Class iwiBase_Field
       m_ConvType = ConvTypeEnum.Date
       m_DataType = "DateTime"
       If m.Groups(1).Value.Length = 4 Then
-        m_ConvDateFormat = "Y/M/D"
+        m_ConvDateFormat = "YMD"
       ElseIf m.Groups(2).Value = "." Or Val(m.Groups(1).Value) > 12 Then
-        m_ConvDateFormat = "D/M/Y"
+        m_ConvDateFormat = "DMY"
       Else
-        m_ConvDateFormat = "M/D/Y"
+        m_ConvDateFormat = "MDY"
       End If
     ElseIf Regex.IsMatch(s, "^[-+(]?[\d.,]*\d[)-]?$") Then
       m_ConvType = ConvTypeEnum.Numeric

@@ -747,6 +747,9 @@ Friend MustInherit Class iwiBase_Import
     If Not m_PreviewMode Then
       m_Log_FileNo = FreeFile()
       FileOpen(m_Log_FileNo, fn, OpenMode.Output, OpenAccess.Write)
+      ' Without a log file (none given, or it cannot be opened) the number stays free for the
+      ' output's FreeFile, and log lines must not go there.
+      If Err.Number <> 0 Then m_Log_FileNo = -1
     End If
 
     Log_Message("========= START IMPORT ========== " & g_SoftwareName & " 14.1.0")
@@ -868,9 +871,9 @@ Friend MustInherit Class iwiBase_Import
 
     On Error Resume Next
 
-    ' A name containing ":" or "\\" is treated as a full path; any other name is prefixed with the
-    ' current directory.
-    If (InStr(Filename, ":") Or InStr(Filename, "\\")) Then
+    ' A name containing ":" or "\\", or a rooted one such as "/in/a.txt", is treated as a full path;
+    ' any other name is prefixed with the current directory.
+    If (InStr(Filename, ":") Or InStr(Filename, "\\")) OrElse Path.IsPathRooted(Filename) Then
       Return Filename
     End If
     Dim s As String = CurDir()
@@ -885,9 +888,9 @@ Friend MustInherit Class iwiBase_Import
 
     Dim s As String = FileFull(Filename)
     Dim i As Integer
-    ' If the path has no backslash, the loop ends at 0 and the whole string is returned.
+    ' If the path has no backslash or slash, the loop ends at 0 and the whole string is returned.
     For i = Len(s) To 1 Step -1
-      If Mid(s, i, 1) = "\" Then
+      If Mid(s, i, 1) = "\" Or Mid(s, i, 1) = "/" Then
         Exit For
       End If
     Next i

@@ -80,12 +80,13 @@ Friend Class iwiExcel_Feeder
         m_tbl = Nothing
         Try
             Dim iExcelRange As Integer
-            ' A non-numeric sheet setting is reported, and the first sheet is used instead.
-            If Not Integer.TryParse(m_iwiExcel.m_ExcelRange, iExcelRange) Then
+            ' A non-numeric sheet setting is reported, and the first sheet is used instead. A sheet name
+            ' as the design dialog stores it ("Sheet1$", as the Excel driver lists sheets) picks that sheet.
+            If Not m_iwiExcel.m_ExcelRange.EndsWith("$") AndAlso Not Integer.TryParse(m_iwiExcel.m_ExcelRange, iExcelRange) Then
                 m_ErrorMessageDelegate(basSWLang.g_Text("warnExcelRange", m_iwiExcel.m_ExcelRange, filename))
                 iExcelRange = 1
             End If
-            m_sh = m_wb.Worksheets(iExcelRange)
+            m_sh = m_wb.Worksheets(If(iExcelRange > 0, CObj(iExcelRange), m_iwiExcel.m_ExcelRange.TrimEnd("$"c)))
             With m_sh.Cells
                 Dim c1 As Integer = 1
                 Dim c2 As Integer = .SpecialCells(Microsoft.Office.Interop.Excel.XlCellType.xlCellTypeLastCell).Column

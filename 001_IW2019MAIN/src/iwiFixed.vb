@@ -163,6 +163,9 @@
     End Sub
 
     Friend Overrides Function CreateImportClass() As iwiBase_Import
+        ' Each line is tested against the markers in this order, so a header or footer marker
+        ' (numbered after the record marker) is read before the record on that line is appended.
+        If m_Markers IsNot Nothing Then LoadModel_SortMarkers()
         Return New iwiBaseMrk_Import(Me, New iwiFixed_Feeder)
     End Function
     Friend Overrides Sub ShowDesignDialog(ByVal impwiz As ImportWizardSDK)

@@ -219,6 +219,8 @@ Friend Class iwiHtml_Feeder
 			End If
 			' Returns Nothing once imptype_H_tblnocur reaches imptype_H_tblnocnt without a row.
 			imptype_H_tblnocur = imptype_H_tblnocur + 1
+			' The next table of the list goes on in the same way as the first.
+			If imptype_H_tblnocur < imptype_H_tblnocnt Then tbl_NextRowInit(imptype_H_tblno(imptype_H_tblnocur), NR_fldcntmax, NR_emb_tbl_mode)
 		Loop While imptype_H_tblnocur < imptype_H_tblnocnt
 		LoadFieldOfNextLine = Nothing
 	End Function

@@ -38,6 +38,10 @@ Friend Class iwiWhole_Import
             ' moves on to the next file instead of ending the import.
             While (m_ImportRunning)
                 If Not ImportFetchRow_NextFile() Then Exit While            ' no more files to import.
+                ' The file's variables are the fields' loaded values, converted before the append.
+                For Each fld As iwiBase_Field In m_iwiWhole.Fields
+                    ImportFetchRow_FieldConvert_BASE(fld, False)
+                Next
                 If ImportFetchRow_Append_BASE() Then                        ' Create a new record based on the data just read in.
                     Return True                                             ' Returns true if the iwb_file record was successfully created.
                 End If                                                      ' If error (or user-defined constraint [skip]), then try next row... or EXIT (eof read).

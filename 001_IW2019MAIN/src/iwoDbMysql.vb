@@ -1,4 +1,4 @@
-Imports MySql.Data.MySqlClient
+Imports MySqlConnector
 
 <System.Runtime.InteropServices.ComVisible(False)> Public Class iwoDbMysql
   Inherits iwoBaseDb

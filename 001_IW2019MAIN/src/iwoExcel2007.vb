@@ -175,9 +175,9 @@ Public Class iwoExcel2007 : Inherits iwoBase
                         ' A non-numeric value in a numeric field leaves the cell empty.
                         If IsNumeric(.Data) Then m_sh.CellDouble(m_r, col, 0, CDbl(.Data))
                     Case "D"
-                        ' CDate runs before the call, so data that cannot convert to a date throws
-                        ' InvalidCastException.
-                        If Not m_sh.CellDateTry(m_r, col, CDate(.Data)) Then
+                        ' An empty (DBNull) or non-date value leaves the cell empty, like a
+                        ' non-numeric value above.
+                        If IsDate(.Data) AndAlso Not m_sh.CellDateTry(m_r, col, CDate(.Data)) Then
 
                         End If
                     Case Else

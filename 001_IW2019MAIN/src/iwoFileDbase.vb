@@ -167,17 +167,18 @@ Imports System
         For i = 0 To fldcount - 1
             Select Case fld(i).Type
                 Case "C"
-                    s = VB.Left(cstr1(CStr(m_import.DataFields(i).Data)), fld(i).Size)
+                    s = VB.Left(cstr1(m_import.DataFields(i).Data), fld(i).Size)
                     s = s + Space(fld(i).Size - Len(s))
                     FilePut(f, s)
                 Case "N"
                     ' Mantissa and exponent give 19 characters, or 20 with a minus sign. The value
-                    ' is right-aligned in the 20-wide field.
-                    s = Format(m_import.DataFields(i).Data, ".00000000000000E+00")
+                    ' is right-aligned in the 20-wide field. VB6's Format gives "" for an empty
+                    ' (DBNull) value, which is written as blanks.
+                    s = VB.Compatibility.VB6.Format(m_import.DataFields(i).Data, ".00000000000000E+00")
                     s = Space(fld(i).Size - Len(s)) + s
                     FilePut(f, s)
                 Case "D"
-                    s = Format(m_import.DataFields(i).Data, "yyyyMMdd")
+                    s = VB.Compatibility.VB6.Format(m_import.DataFields(i).Data, "yyyyMMdd")
                     ' Any value that does not format to exactly 8 characters is written as an
                     ' empty date.
                     If Len(s) <> 8 Then s = "00000000"
@@ -272,7 +273,7 @@ Imports System
         FilePut(f, CByte(13))
     End Sub
 
-    Private Function cstr1(ByVal s As String) As String
+    Private Function cstr1(ByVal s As Object) As String
         On Error Resume Next
         cstr1 = s
     End Function
