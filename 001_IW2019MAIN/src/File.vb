@@ -220,7 +220,7 @@ caught:
       ' Html sets the qualifier to Nothing, so this branch only writes delimited files and needs
       ' no HTML encoding.
       m_File.Write(m_delim_TextQual)
-      m_File.Write(s.Replace(m_delim_TextQual, m_delim_TextQualReplace))
+      m_File.Write(CStr(s).Replace(m_delim_TextQual, m_delim_TextQualReplace))
       m_File.Write(m_delim_TextQual)
     End If
   End Sub
