@@ -711,13 +711,17 @@ Err_Trap:
 
         Try
             ' Uses its own engine and a read-only open so the table list can be read without the
-            ' import's connection.
+            ' import's connection. The add-in lists the database open in Access, which it writes to.
+            If g_AddinAppAccess IsNot Nothing Then
+                db = g_AddinAppAccess.CurrentDb()
+            Else
             e = New DAO.DBEngine
             ws = e.CreateWorkspace("MainWS", _
                 Username, m_iwo.m_Password, _
                 DAO.WorkspaceTypeEnum.dbUseJet)
             db = ws.OpenDatabase(DatabaseFile, _
                 False, True, m_iwo.m_ConnectStringDao)
+            End If
 
             ReDim Result(db.TableDefs.Count - 1)
             x = 0
