@@ -38,7 +38,7 @@ Public Class SdkAddInTests
   <Fact>
   Public Sub SdkOpensModelFetchesRowsAndRunsIt()
     Dim dir As String = Path.Combine(Path.GetTempPath(), "sdk" & Guid.NewGuid.ToString("N"))
-    Dim cwd As String = Environment.CurrentDirectory
+    Dim cwd As String = Path.GetTempPath()
     IW_Quiet = True
     Try
       Dim sdk As New ImportWizardSDK
@@ -68,7 +68,7 @@ Public Class SdkAddInTests
   <Fact>
   Public Sub AddInGoRunLeavesRecordsInTheHostsOutput()
     Dim dir As String = Path.Combine(Path.GetTempPath(), "addin" & Guid.NewGuid.ToString("N"))
-    Dim cwd As String = Environment.CurrentDirectory
+    Dim cwd As String = Path.GetTempPath()
     IW_Quiet = True
     Try
       Dim fn As String = SavedModel(dir)
