@@ -65,7 +65,7 @@ Inherits iwoAccessBase
     End Function
     
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-        Return iwoBase.CapabilitiesEnum.TableAppend Or iwoBase.CapabilitiesEnum.TableEmpty Or iwoBase.CapabilitiesEnum.TableDrop Or iwoBase.CapabilitiesEnum.RecordInsert Or iwoBase.CapabilitiesEnum.RecordUpdate
+        Return iwoBase.CapabilitiesEnum.All
     End Function
     
     Friend Overrides Sub Dialog_ViewTable()

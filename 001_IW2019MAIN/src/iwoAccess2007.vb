@@ -94,11 +94,7 @@ Partial Friend Class iwoAccess2007
     End Function
 
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-        Return _
-            iwoBase.CapabilitiesEnum.TableAppend Or _
-            iwoBase.CapabilitiesEnum.TableEmpty Or _
-            iwoBase.CapabilitiesEnum.TableDrop Or _
-            iwoBase.CapabilitiesEnum.RecordInsert Or iwoBase.CapabilitiesEnum.RecordUpdate
+        Return iwoBase.CapabilitiesEnum.All
     End Function
 
     Friend Overrides Sub Dialog_ViewTable()

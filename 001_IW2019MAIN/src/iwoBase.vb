@@ -39,6 +39,10 @@
         TableDrop = 4
         RecordInsert = 8
         RecordUpdate = 16
+        ''' <summary>
+        ''' Every table and record action.
+        ''' </summary>
+        All = TableAppend Or TableEmpty Or TableDrop Or RecordInsert Or RecordUpdate
 
     End Enum
 

@@ -29,7 +29,7 @@ Imports MySqlConnector
     m_ConnectStringPost = ""
   End Sub
   Friend Overrides Function Capabilities() As CapabilitiesEnum
-    Return CapabilitiesEnum.TableAppend Or CapabilitiesEnum.TableEmpty Or CapabilitiesEnum.TableDrop Or CapabilitiesEnum.RecordInsert Or CapabilitiesEnum.RecordUpdate
+    Return CapabilitiesEnum.All
   End Function
 
   ''' <summary>

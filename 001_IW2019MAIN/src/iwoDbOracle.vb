@@ -36,7 +36,7 @@ Public Class iwoDbOracle : Inherits iwoBaseDb
 		m_ConnectString = ""
 	End Sub
 	Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-		Return TableAppend Or TableEmpty Or CapabilitiesEnum.TableDrop Or CapabilitiesEnum.RecordInsert Or CapabilitiesEnum.RecordUpdate
+		Return CapabilitiesEnum.All
 	End Function
 
 	''' <summary>

@@ -31,7 +31,7 @@ Imports System.Xml.Serialization
     End Sub
 
     Friend Overrides Function Capabilities() As CapabilitiesEnum
-        Return CapabilitiesEnum.TableAppend Or CapabilitiesEnum.TableEmpty Or CapabilitiesEnum.TableDrop Or CapabilitiesEnum.RecordInsert Or CapabilitiesEnum.RecordUpdate
+        Return CapabilitiesEnum.All
     End Function
 
     Friend Overrides ReadOnly Property ConnectString(Optional ByVal skipdb As Boolean = False) As String
