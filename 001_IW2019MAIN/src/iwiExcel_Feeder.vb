@@ -82,7 +82,7 @@ Friend Class iwiExcel_Feeder
             Dim iExcelRange As Integer
             ' A non-numeric sheet setting is reported, and the first sheet is used instead. A sheet name
             ' as the design dialog stores it ("Sheet1$", as the Excel driver lists sheets) picks that sheet.
-            If Not m_iwiExcel.m_ExcelRange.EndsWith("$") AndAlso Not Integer.TryParse(m_iwiExcel.m_ExcelRange, iExcelRange) Then
+            If Right(m_iwiExcel.m_ExcelRange, 1) <> "$" AndAlso Not Integer.TryParse(m_iwiExcel.m_ExcelRange, iExcelRange) Then
                 m_ErrorMessageDelegate(basSWLang.g_Text("warnExcelRange", m_iwiExcel.m_ExcelRange, filename))
                 iExcelRange = 1
             End If
