@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports System.Drawing.Design
+Imports System.Windows.Forms.Design
 
 ''' <summary>
 ''' Settings shown in a PropertyGrid. The grid sees one property per PropertySpec; the values are
@@ -208,7 +209,8 @@ Friend Class PropertySpec
     Private m_ComboEditable As Boolean
 
     ''' <summary>
-    ''' Raised when a combo list drops down; the handler may refill it with Combo_Setup.
+    ''' Raised once each time the combo list is opened (not when the grid paints or selects the
+    ''' row); the handler may refill it with Combo_Setup.
     ''' </summary>
     Friend Event Combo_GetValuesEvent(ByVal ps As PropertySpec)
     ''' <summary>
@@ -278,6 +280,7 @@ Friend Class PropertySpec
             If keys Is Nothing Then m_ComboKeys.AddRange(texts) Else m_ComboKeys.AddRange(keys)
         End If
         If m_Converter Is Nothing Then m_Converter = New ComboConverter(Me)
+        If m_Editor Is Nothing Then m_Editor = New SpecEditor(Me, EditorKind.ComboList)
     End Sub
 
     ''' <summary>
@@ -351,11 +354,13 @@ Friend Class PropertySpec
         EditDialog
         EditEvent
         FileOpen
+        ComboList
     End Enum
 
     ''' <summary>
-    ''' Drop-down list of the combo texts; exclusive for ComboList_Setup, editable for
-    ''' Combo_Setup. Each drop-down first lets Combo_GetValuesEvent handlers refill the list.
+    ''' The combo texts for the grid; exclusive for ComboList_Setup, editable for Combo_Setup. The
+    ''' grid asks for them whenever it paints or selects the row, so they are the list as last
+    ''' filled; the drop-down (SpecEditor) refills it.
     ''' </summary>
     Private Class ComboConverter : Inherits StringConverter
         Private m_Spec As PropertySpec
@@ -369,14 +374,14 @@ Friend Class PropertySpec
             Return Not m_Spec.m_ComboEditable
         End Function
         Public Overrides Function GetStandardValues(ByVal context As ITypeDescriptorContext) As StandardValuesCollection
-            m_Spec.Combo_GetValues()
             Return New StandardValuesCollection(m_Spec.m_ComboValues.ToArray)
         End Function
     End Class
 
     ''' <summary>
-    ''' The "..." button of EditDialog_Setup, Editor_Setup and FileOpenDialog_Setup. A cancelled
-    ''' dialog returns the value unchanged.
+    ''' The "..." button of EditDialog_Setup, Editor_Setup and FileOpenDialog_Setup, and the
+    ''' drop-down of the combos, which first lets Combo_GetValuesEvent handlers refill the list. A
+    ''' cancelled dialog or a drop-down closed without a pick returns the value unchanged.
     ''' </summary>
     Private Class SpecEditor : Inherits UITypeEditor
         Private m_Spec As PropertySpec
@@ -386,6 +391,7 @@ Friend Class PropertySpec
             m_Kind = kind
         End Sub
         Public Overrides Function GetEditStyle(ByVal context As ITypeDescriptorContext) As UITypeEditorEditStyle
+            If m_Kind = EditorKind.ComboList Then Return UITypeEditorEditStyle.DropDown
             Return UITypeEditorEditStyle.Modal
         End Function
         Public Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
@@ -400,6 +406,26 @@ Friend Class PropertySpec
                     If context IsNot Nothing AndAlso TypeOf context.Instance Is PropertyBag Then owner = CType(context.Instance, PropertyBag).m_Control
                     m_Spec.m_FileDialog.FileName = CStr(value)
                     If m_Spec.m_FileDialog.ShowDialog(owner) = DialogResult.OK Then value = m_Spec.m_FileDialog.FileName
+                Case EditorKind.ComboList
+                    m_Spec.Combo_GetValues()
+                    Dim svc As IWindowsFormsEditorService = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
+                    If svc Is Nothing OrElse m_Spec.m_ComboValues.Count = 0 Then Return value
+                    Dim lst As New ListBox With {.IntegralHeight = False}
+                    lst.Items.AddRange(m_Spec.m_ComboValues.ToArray)
+                    lst.SelectedItem = value
+                    lst.Height = lst.ItemHeight * Math.Max(1, Math.Min(15, lst.Items.Count)) + 4
+                    Dim picked As Boolean = False
+                    AddHandler lst.MouseUp, Sub()
+                                                picked = lst.SelectedItem IsNot Nothing
+                                                svc.CloseDropDown()
+                                            End Sub
+                    AddHandler lst.KeyDown, Sub(sender As Object, e As KeyEventArgs)
+                                                If e.KeyCode <> Keys.Enter AndAlso e.KeyCode <> Keys.Escape Then Exit Sub
+                                                picked = e.KeyCode = Keys.Enter AndAlso lst.SelectedItem IsNot Nothing
+                                                svc.CloseDropDown()
+                                            End Sub
+                    svc.DropDownControl(lst)
+                    If picked Then value = lst.SelectedItem
             End Select
             Return value
         End Function

@@ -235,9 +235,25 @@ Public Class iwoDbOdbc
       End Try
    End Sub
 
+   ''' <summary>
+   ''' The tables of the database the connect string opens (its schema in MySQL/MariaDB, its
+   ''' catalog in PostgreSQL, system schemas left out), from the SQL standard's INFORMATION_SCHEMA.
+   ''' Errors reach the caller.
+   ''' </summary>
    Private Function GetTableNames() As String()
-      Dim ret As String() = Nothing
-      Return (ret)
+      Dim list As New ArrayList
+      Using con As OdbcConnection = CType(NewConnection(), OdbcConnection)
+         con.Open()
+         Dim com As New OdbcCommand("SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE (TABLE_SCHEMA = ? OR TABLE_CATALOG = ?) AND TABLE_SCHEMA NOT IN ('information_schema', 'pg_catalog') ORDER BY TABLE_NAME", con)
+         com.Parameters.AddWithValue("@p1", con.Database)
+         com.Parameters.AddWithValue("@p2", con.Database)
+         Using rd As OdbcDataReader = com.ExecuteReader()
+            Do While rd.Read
+               list.Add(rd.GetString(0))
+            Loop
+         End Using
+      End Using
+      Return CType(list.ToArray(GetType(String)), String())
    End Function
 
 End Class

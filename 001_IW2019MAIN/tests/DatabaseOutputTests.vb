@@ -143,6 +143,31 @@ Public Class DatabaseOutputTests
     ImportActions(o, MariaOdbc, "t_odbc")
   End Sub
 
+  ''' <summary>
+  ''' The grid's Table Name list: painting it (the converter's values) fetches nothing; the output's
+  ''' handler lists the tables of the connect string's database, MariaDB and PostgreSQL through
+  ''' unixODBC, without system tables.
+  ''' </summary>
+  <Fact>
+  Public Sub OdbcTableNameListHoldsTheDatabasesTables()
+    For Each cs As String In {MariaOdbc, PgOdbc}
+      Using con As New Odbc.OdbcConnection(cs)
+        con.Open()
+        Call New Odbc.OdbcCommand("CREATE TABLE IF NOT EXISTS t_list (a INT)", con).ExecuteNonQuery()
+      End Using
+      Dim o As New iwoDbOdbc
+      o.SetDefaults("t")
+      o.m_ConnectString = cs
+      Dim ps As PropertySpec = o.PropertyBag("TableName")
+      Assert.Empty(ps.m_Converter.GetStandardValues())
+      o.PropGrid_EventHandlerGetTableNames(ps)
+      Dim names() As String = ps.m_Converter.GetStandardValues().Cast(Of String).ToArray
+      Assert.Contains("t_list", names)
+      Assert.DoesNotContain("pg_type", names)
+      Assert.DoesNotContain("TABLES", names)
+    Next
+  End Sub
+
   <Fact>
   Public Sub OdbcDialogListsDriversAndTestsConnection()
     Dim drivers As String = "", good As String = "", bad As String = ""
