@@ -330,7 +330,7 @@ End Class
     m_OutputFile = name + "_Output.htm"
   End Sub
   Friend Overrides Sub Dialog_ViewTable()
-    Url_Open(Me.OutputFile)
+    Url_Open(System.IO.Path.GetFullPath(Me.OutputFile))
   End Sub
 End Class
 #End Region

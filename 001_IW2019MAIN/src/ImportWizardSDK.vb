@@ -138,7 +138,7 @@ Public Class ImportWizardSDK
         m_model = New iwModel
 
         Dim dirName, baseName As String
-        dirName = IO.Path.GetDirectoryName(SourceFileToCheck) & "\"
+        dirName = IO.Path.GetDirectoryName(SourceFileToCheck) & IO.Path.DirectorySeparatorChar
         baseName = IO.Path.GetFileNameWithoutExtension(SourceFileToCheck)
         With m_model
             .Input = Input

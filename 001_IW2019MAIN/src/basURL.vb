@@ -6,6 +6,7 @@ Module basURL
     pSystem.StartInfo.FileName = "rundll32.exe"
     pSystem.StartInfo.Arguments = "url.dll,FileProtocolHandler " & url
     pSystem.StartInfo.UseShellExecute = True
+    If Environment.OSVersion.Platform = PlatformID.Unix Then pSystem.StartInfo = New ProcessStartInfo("xdg-open", """" & url & """") With {.UseShellExecute = False}
     pSystem.Start()
   End Function
 
