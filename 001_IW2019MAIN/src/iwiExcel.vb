@@ -18,7 +18,6 @@ Imports System.Xml.Serialization
         PropertyBag_AddTag("Year2000Cutoff", tpProp)
     End Function
 
-    Friend m_FieldNameLine As Integer
     <System.Xml.Serialization.XmlElement("FieldNameLine")> Public Property FieldNameLine_io() As Integer
         Get
             FieldNameLine_io = m_FieldNameLine
@@ -28,7 +27,6 @@ Imports System.Xml.Serialization
         End Set
     End Property
 
-    Friend m_FieldNameChars As FieldNameCharsEnum
     <System.Xml.Serialization.XmlElement("FieldNameChars")> Public Property FieldNameChars_io() As FieldNameCharsEnum
         Get
             FieldNameChars_io = m_FieldNameChars
@@ -38,7 +36,6 @@ Imports System.Xml.Serialization
         End Set
     End Property
 
-    Friend m_FieldNameCase As FieldNameCaseEnum
     <System.Xml.Serialization.XmlElement("FieldNameCase")> Public Property FieldNameCase_io() As FieldNameCaseEnum
         Get
             FieldNameCase_io = m_FieldNameCase

@@ -215,22 +215,30 @@ Public Class OfficePdfTests
     End Try
   End Sub
 
+  ''' <summary>
+  ''' The design dialog lists the sheets, and Build Model takes the field names from the header
+  ''' line in the chosen case and characters.
+  ''' </summary>
   <Fact>
-  Public Sub ExcelDesignDialogListsTheSheets()
+  Public Sub ExcelDesignDialogListsTheSheetsAndBuildsNamesFromTheHeader()
     Dim dir As String = TempDir()
     Try
       Dim src As String = Path.Combine(dir, "in.xlsx")
-      WriteXlsx(src, {"Smith", 12.5, #3/4/2021#})
+      WriteXlsx(src, {"Name", "Unit Price", "When"}, {"Smith", 12.5, #3/4/2021#})
       Dim sdk As New ImportWizardSDK
-      sdk.m_model = NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, New iwoFileDelim, src)
+      sdk.m_model = NewModel(New iwiExcel With {.m_ExcelRange = "Data$", .FieldNameLine_io = 1,
+                                                .FieldNameCase_io = iwiBase.FieldNameCaseEnum.UpperCase,
+                                                .FieldNameChars_io = iwiBase.FieldNameCharsEnum.ReplaceWithUnderscore}, New iwoFileDelim, src)
       Dim items() As String = Nothing
       Dim frm As New iwiExcel_frmDesign
       AddHandler frm.Shown, Sub()
                               items = frm.txtExcelRange.Items.Cast(Of String).ToArray
+                              frm.cmdBuild.PerformClick()
                               frm.Close()
                             End Sub
       frm.ShowForm(sdk)
       Assert.Equal({"Notes$", "Data$"}, items)
+      Assert.Equal({"NAME", "UNIT_PRICE", "WHEN"}, sdk.m_model.Input.Fields_io.Select(Function(f) f.Name))
     Finally
       Directory.Delete(dir, True)
     End Try
