@@ -254,7 +254,7 @@ Public Class ImportWizardSDK
             .Filter = "Import Wizard Models (*.iwm)|*.iwm" & _
                   "|Text Files (*.txt)|*.txt" & _
                   "|All Files (*.*)|*.*"
-            .ShowDialog()
+            If .ShowDialog() <> DialogResult.OK Then .FileName = ""
             fn = .FileName
         End With
         d.Dispose()

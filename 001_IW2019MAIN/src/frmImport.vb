@@ -108,6 +108,7 @@ Friend Class frmImport
 		' The import runs on the UI thread inside this handler. ShowDialog in _ShowForm returns
 		' only after Close.
 		m_retval = Import2
+		If m_cancel Then m_retval = 3
 		Call impwiz.Import_Close()
 		m_ImportRunning = False
 		
@@ -244,9 +245,9 @@ Friend Class frmImport
 		
 		Dim p
 		p = impwiz.Import_Progress()
-		' Import_Progress gives False when there is no progress to show. Otherwise it gives an
+		' Import_Progress gives Nothing when there is no import to show. Otherwise it gives an
 		' array indexed as used below.
-		If p <> False Then
+		If p IsNot Nothing Then
 			
 			If p(4) > 1 Then
 				' Overall percent across files. p(1) is the current file's percent, p(3) the
@@ -279,7 +280,8 @@ Friend Class frmImport
 				lblTop.Text = ""
 				' Remaining time is the elapsed time scaled by the part still left. Example: 25%
 				' done after 60 s gives 75 / 25 * 60 = 180 s.
-				t = t & g_Text("frmImport_progressTimeRemaining") & " " & hms(((100 - p(1)) / p(1)) * p(5))
+				' At 0 % there is nothing to scale, so none is shown.
+				If p(1) > 0 Then t = t & g_Text("frmImport_progressTimeRemaining") & " " & hms(((100 - p(1)) / p(1)) * p(5))
 			Else
 				lblTop.Text = g_Text("frmImport_progressFileNofMFiles", String.Format("{0:N0}", p(3)), String.Format("{0:N0}", p(4)))
 			End If

@@ -429,7 +429,7 @@ Public MustInherit Class iwoBaseDb : Inherits iwoBase
       ExecuteNonQuery(sql)
       Return True
     Catch ex As System.Exception
-      m_import.Log_Message(g_Text("errTableCreate") & " " & ex.Message)
+      m_import.Log_Message(g_Text("errTableCreate", m_TableName) & " " & ex.Message)
       Return False
     End Try
 

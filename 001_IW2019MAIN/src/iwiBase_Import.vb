@@ -460,6 +460,7 @@ Friend MustInherit Class iwiBase_Import
         m_Log_ErrorInFile = False
         impvar_File = m_model.Input.SourceFileNext
       End If
+NextFile:
       If impvar_File = "" Then
         'import completed
         Exit Do
@@ -469,10 +470,13 @@ Friend MustInherit Class iwiBase_Import
 
       'open the next input file
       If Not FileExists(impvar_File) Then
-        ' A missing source file is logged and skipped, and the loop moves on to the next one. When
-        ' the list is exhausted the function returns False.
+        ' A missing source file is logged and skipped: it gets no finish line and no per-file
+        ' action, and its warning doesn't count for the next file. When the list is exhausted the
+        ' function returns False.
         Log_Message(g_Text("warnSourceNotFound", impvar_File, CurDir))
-        Continue Do
+        m_Log_ErrorInFile = False
+        impvar_File = m_model.Input.SourceFileNext
+        GoTo NextFile
       End If
 
       Log_Message(g_Text("iwiBase_Import_LogMsgFileOpen", impvar_SourceFileIndex, impvar_SourceFileCount, impvar_File))

@@ -19,6 +19,7 @@ Friend Class iwiWhole_Import
                 Log_Message(g_Text("errNoSourceFile"))
                 Return False
             Else
+                StopWatch_ResetStart()
                 Return True
             End If
         Catch e As Exception

@@ -40,6 +40,7 @@ Partial Friend Class iwiXml_Import
             ' No reader yet, so the first fetch opens the first file.
             m_path = ""
             m_XmlReader = Nothing
+            StopWatch_ResetStart()
             Return True
 
         Catch ex As Exception

@@ -54,6 +54,32 @@ Public Class MainWindowTests
     End Try
   End Sub
 
+  ''' <summary>
+  ''' A missing file between two good ones in the source list is logged and skipped: each good
+  ''' file is finished once with its own count and gets its own per-file action (moved, not
+  ''' deleted as a file with warnings).
+  ''' </summary>
+  <Fact>
+  Public Sub MissingListedFileIsSkippedAndEachGoodFileFinishedOnce()
+    Dim dir As String = FormulaTests.NewDir()
+    Try
+      Dim m As iwModel = FormulaTests.DelimModel(dir, "John,Smith,1,2", "Ann,Lee,5,6")
+      File.WriteAllLines(Path.Combine(dir, "in2.csv"), {"Bo,Berg,3,4"})
+      m.Input.m_SourceFile = String.Join(vbLf, {"in.csv", "gone.csv", "in2.csv"}.Select(Function(f) Path.Combine(dir, f)))
+      m.m_OnImportFileOk = iwModel.OnImportAction_Enum.MoveFile
+      m.m_OnImportFileOkArg = "done"
+      m.m_OnImportFileWarning = iwModel.OnImportAction_Enum.DeleteFile
+      Assert.Equal(1, FormulaTests.Run(m))
+      Dim finished() As String = File.ReadAllLines(m.LogFile_exp).Select(Function(l) l.Substring(20)).
+                                   Where(Function(l) l.StartsWith(g_Text("iwiBase_Import_LogMsgFinished", "").Split(" "c)(0))).ToArray
+      Assert.Equal({g_Text("iwiBase_Import_LogMsgFinished", "2"), g_Text("iwiBase_Import_LogMsgFinished", "1")}, finished)
+      Assert.True(File.Exists(Path.Combine(dir, "done", "in.csv")))
+      Assert.True(File.Exists(Path.Combine(dir, "done", "in2.csv")))
+    Finally
+      FormulaTests.Cleanup(dir)
+    End Try
+  End Sub
+
   <Fact>
   Public Sub UnregisteredImportStopsAfter30RecordsButPreviewDoesNot()
     Dim dir As String = FormulaTests.NewDir()
