@@ -119,6 +119,19 @@ Public Class OfficePdfTests
         Assert.Equal({"Name", "Amount", "When", "Smith", "12.5", CStr(#3/4/2021#.ToOADate()), "Jones", "7", CStr(#12/31/2020#.ToOADate())},
                      cells.Select(Function(c) c.InnerText).ToArray)
       End Using
+
+      ' Updated by the key Name, the record's number and date cells stay a number and a date.
+      WriteXlsx(src, {"Jones", 99.25, #6/1/2025#})
+      xo.TableAction = iwoBase.iwTableActionEnum.Append
+      xo.RecordAction = iwoBase.iwRecordActionEnum.Update
+      Dim m As iwModel = NewModel(New iwiExcel With {.m_ExcelRange = "2"}, xo, src, "Name:1", "Amount:2:N", "When:3:D")
+      m.Input.Fields(0).m_UpdateKey = True
+      Run(m)
+      Using doc As SpreadsheetDocument = SpreadsheetDocument.Open(xo.m_OutputFile, False)
+        Dim cells = doc.WorkbookPart.WorksheetParts.First.Worksheet.Descendants(Of S.Cell)().Where(Function(c) c.CellReference.Value.EndsWith("5")).ToList
+        Assert.Equal({"Jones", "99.25", CStr(#6/1/2025#.ToOADate())}, cells.Select(Function(c) c.InnerText).ToArray)
+        Assert.True(cells(1).DataType Is Nothing AndAlso cells(2).DataType Is Nothing AndAlso cells(2).StyleIndex IsNot Nothing)
+      End Using
     Finally
       Directory.Delete(dir, True)
     End Try

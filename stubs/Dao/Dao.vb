@@ -254,9 +254,13 @@ Namespace Global.Microsoft.Office.Interop.Access.Dao
             End Get
         End Property
 
-        ''' <summary>Creates the table in the file from the fields appended to the TableDef.</summary>
+        ''' <summary>
+        ''' Creates the table in the file from the fields appended to the TableDef; an empty name
+        ''' raises DAO error 3125.
+        ''' </summary>
         Public Sub Append(ByVal [Object] As Object)
             Dim tdf As TableDef = [Object]
+            If Trim(tdf.Name) = "" Then Throw DBEngine.DaoError(3125, "'" & tdf.Name & "' is not a valid name.")
             Dim Cols As New List(Of String)
             For Each fld As Field In tdf.Fields
                 Cols.Add("[" & fld.Name & "] " & fld.SqlType())

@@ -269,7 +269,8 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
         ''' <summary>
         ''' One cell gives its value; more give a 2-D array counted from 1. Setting a 2-D array fills
-        ''' the cells it covers from the top left; any other value goes into every cell.
+        ''' the cells it covers from the top left; any other value goes into every cell. A string
+        ''' set is taken as Excel takes typed text (see Typed).
         ''' </summary>
         Public Property Value() As Object
             Get
@@ -287,14 +288,27 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 For r As Integer = m_R1 To m_R2
                     For c As Integer = m_C1 To m_C2
                         If arr Is Nothing Then
-                            m_Ws.SetValue(r, c, v)
+                            m_Ws.SetValue(r, c, Typed(r, c, v))
                         ElseIf arr.Rank = 2 AndAlso r - m_R1 < arr.GetLength(0) AndAlso c - m_C1 < arr.GetLength(1) Then
-                            m_Ws.SetValue(r, c, arr.GetValue(arr.GetLowerBound(0) + r - m_R1, arr.GetLowerBound(1) + c - m_C1))
+                            m_Ws.SetValue(r, c, Typed(r, c, arr.GetValue(arr.GetLowerBound(0) + r - m_R1, arr.GetLowerBound(1) + c - m_C1)))
                         End If
                     Next
                 Next
             End Set
         End Property
+
+        ''' <summary>
+        ''' A string that reads as a number or a date (in the current culture) becomes that number
+        ''' or date, as when it is typed into Excel; in a cell formatted as text ("@") it stays text.
+        ''' </summary>
+        Private Function Typed(ByVal r As Integer, ByVal c As Integer, ByVal v As Object) As Object
+            Dim s As String = TryCast(v, String)
+            If s Is Nothing OrElse m_Ws.GetFormat(r, c) = "@" Then Return v
+            Dim d As Double, t As Date
+            If Double.TryParse(s, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.CurrentCulture, d) Then Return d
+            If Date.TryParse(s, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, t) Then Return t
+            Return v
+        End Function
 
         ''' <summary>
         ''' As Value. Excel gives date cells here as serial numbers; this stand-in gives them as
