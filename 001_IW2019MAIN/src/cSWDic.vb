@@ -77,7 +77,7 @@ Class cSWDic
         Dim i As Integer = 0
         For Each param As String In params
             ' Placeholders are replaced by argument position. For example, "Row {0}" with args {5}
-            ' gives "Row 5".
+            ' gives "Row 5". The text table's "%1%" is the first argument too: "Row %1%" gives the same.
             str = str.Replace("{" & i & "}", params(i))
             str = str.Replace("%" & (i + 1) & "%", param)
             i = i + 1

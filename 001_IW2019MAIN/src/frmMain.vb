@@ -389,7 +389,7 @@ Friend Class frmMain
             Me.Close()
 
         Else
-            ' 2 means no model was loaded. Otherwise the result is whatever Import returns, which
+            ' 2 means no model was loaded. Otherwise the result is the import dialog's, which
             ' is 3 on cancel.
             ShowGo = 2
         End If

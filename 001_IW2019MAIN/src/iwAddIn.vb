@@ -2,14 +2,15 @@ Imports System.Windows.Forms
 
 Imports Microsoft.VisualBasic.Compatibility
 
-Imports IW2019MAIN
-Imports IW2019MAIN.basSW
-Imports IW2019MAIN.basSWLang
-Imports IW2019MAIN.basIW
-Imports IW2019MAIN.bas_Global
+Imports ImportWizard2019
+Imports ImportWizard2019.basSW
+Imports ImportWizard2019.basSWLang
+Imports ImportWizard2019.basIW
+Imports ImportWizard2019.bas_Global
 
 Imports System.CodeDom.Compiler
 Imports Microsoft.VisualBasic
+Imports ImportWizard2019.basTextAssay
 
 
 Public Class iwAddIn
@@ -50,7 +51,7 @@ Public Class iwAddIn
         If iw_init() = False Then Return 2
 
         If Len(ModelFile) > 0 Then
-            iwAddIn.OpenModel(m_iw, ModelFile, SourceFile, DestTable, TableAction, RecordAction)
+            IWADDIN.OpenModel(m_iw, ModelFile, SourceFile, DestTable, TableAction, RecordAction)
         End If
         Return m_iw.Dialog_MainAddIn()
     End Function
@@ -148,7 +149,7 @@ Public Class iwAddIn
             g_AddinAppExcel = m_application
             Dim v = getVersionMajor(g_AddinAppExcel.Version)
 
-            If (v <= 0 Or v > iwAddIn.MAX_OFFICE_VERSION) Then
+            If (v <= 0 Or v > IWADDIN.MAX_OFFICE_VERSION) Then
                 GoTo _incorrectVersion
             End If
             g_SoftwareName = "Import Wizard 2019 Excel Add-In"
@@ -160,7 +161,7 @@ Public Class iwAddIn
             If (InStr(1, app, "access") > 0) Then
                 g_AddinAppAccess = m_application
                 Dim v = getVersionMajor(g_AddinAppAccess.SysCmd(Access_AcSysCmdAction_acSysCmdAccessVer))
-                If (v <= 0 Or v > iwAddIn.MAX_OFFICE_VERSION) Then
+                If (v <= 0 Or v > IWADDIN.MAX_OFFICE_VERSION) Then
                     GoTo _incorrectVersion
                 End If
                 g_SoftwareName = "Import Wizard 2019 Access Add-In"

@@ -115,17 +115,16 @@ Public Class iwModel
 
 #Region "File"
   ''' <summary>
-  ''' Reads a model file. A model with an open password asks for it (the password argument answers
-  ''' instead, as for the SDK); a wrong or missing password gives Nothing. Errors reading the file
-  ''' are thrown to the caller.
+  ''' Reads a model file. A model with an open password asks for it; a wrong password, or none when
+  ''' quiet, gives Nothing. Errors reading the file are thrown to the caller.
   ''' </summary>
-  Friend Shared Function ModelOpen(ByVal fn As String, Optional ByVal password As String = Nothing) As iwModel
-    Dim model As iwModel
+  Friend Shared Function ModelOpen(ByVal fn As String) As iwModel
+    Dim model As iwModel, password As String = ""
     Using fs As New FileStream(fn, FileMode.Open, FileAccess.Read, FileShare.Read)
       model = CType(New XmlSerializer(GetType(iwModel)).Deserialize(fs), iwModel)
     End Using
     If model.m_PasswordOpen <> "" Then
-      If password Is Nothing And Not IW_Quiet Then password = InputBox(g_Text("frmPwdChk_Label"), g_Text("frmPwdChk_Caption"))
+      If Not IW_Quiet Then password = InputBox(g_Text("frmPwdChk_Label"), g_Text("frmPwdChk_Caption"))
       If password <> model.m_PasswordOpen Then
         If Not IW_Quiet Then g_MsgBx(g_Text("frmPwdChk_ErrPwd"), MsgBoxStyle.OkOnly)
         Return Nothing

@@ -238,7 +238,8 @@ Public Class iwiHtml
         End Sub
 
         ''' <summary>
-        ''' Strip Tags defaults to on.
+        ''' Strip Tags defaults to on. Being Friend, this field is not written by XmlSerializer,
+        ''' unlike the tagged public properties.
         ''' </summary>
-        <System.Xml.Serialization.XmlElement("StripTags")> Public m_StripTags As Boolean = True
+        Friend m_StripTags As Boolean = True
     End Class

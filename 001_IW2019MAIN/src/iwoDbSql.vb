@@ -68,12 +68,7 @@ Public Class iwoDbSql : Inherits iwoBaseDb
     End Sub
 
     Friend Overrides Function Capabilities() As iwoBase.CapabilitiesEnum
-        ' Summing the flags gives their combination only while each flag is a distinct single bit.
-        Return iwoBase.CapabilitiesEnum.TableAppend _
-            + iwoBase.CapabilitiesEnum.TableDrop _
-            + iwoBase.CapabilitiesEnum.RecordInsert _
-            + iwoBase.CapabilitiesEnum.TableEmpty _
-            + iwoBase.CapabilitiesEnum.RecordUpdate
+        Return iwoBase.CapabilitiesEnum.All
     End Function
 
     ''' <summary>

@@ -1,10 +1,9 @@
 ''' <summary>
-''' Result codes of an import run, as kept in iwiBase_Import.m_ErrorCode.
+''' The result code of an import run, as kept in iwiBase_Import.m_ErrorCode, that general.vb
+''' tests for.
 ''' </summary>
 Friend Class lanwrt
   Friend Enum xfErrors
-    xfErrNone = 0
-    xfErrWarning = 1
     ''' <summary>
     ''' The import failed (an E1.. error was logged).
     ''' </summary>

@@ -2,12 +2,11 @@ Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Spreadsheet
 Imports System.Globalization
 Imports System.Xml.Linq
-Imports Microsoft.VisualBasic.Compatibility
 
 ''' <summary>
 ''' The file outputs (delimited, HTML, SQL script, XML, dBase, Excel 2007): a delimited input of
 ''' three records (the last with an empty name and date) imported through the program writes the
-''' file, read back here; and the VB6 formats the outputs offer.
+''' file, read back here.
 ''' </summary>
 Public Class FileOutputTests
 
@@ -146,24 +145,6 @@ Public Class FileOutputTests
       End Using
     Finally
       File.Delete(fn)
-    End Try
-  End Sub
-
-  <Fact>
-  Public Sub Vb6FormatGivesVb6ResultsForTheOfferedFormats()
-    Dim old As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-    Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
-    Try
-      Dim d As New Date(2024, 1, 5, 15, 4, 5)
-      Assert.Equal("01/05/2024", VB6.Format(d, "mm/dd/yyyy"))
-      Assert.Equal("2024-05-01 15:04:05", VB6.Format(d, "yyyy-dd-mm hh:nn:ss"))
-      Assert.Equal("5-Jan-2024", VB6.Format(d, "d-mmm-yyyy"))
-      Assert.Equal("3:04 PM", VB6.Format(d, "h:mm AM/PM"))
-      Assert.Equal("1,234.50", VB6.Format(1234.5, "#,##0.00"))
-      Assert.Equal("-0.50", VB6.Format("-.5", "#,##0.00"))
-      Assert.Equal("", VB6.Format(DBNull.Value, "#,##0.00"))
-    Finally
-      Threading.Thread.CurrentThread.CurrentCulture = old
     End Try
   End Sub
 

@@ -129,8 +129,8 @@ Public Class InputTests
   Public Sub DelimitedAndFixedModelsFromTheirDialogsPreviewAndImport()
     Try
       ' Delimited: field names from line 1 (upper case, special characters removed), a date field,
-      ' a code page.
-      Dim wiz As ImportWizardSDK = NewWizard(Of iwiDelim)(Nothing, "a.csv", "Name;Born (d);Amount" & vbCrLf & "Müller;31.12.2019;1.5" & vbCrLf & "Jones;01.02.2020;2" & vbCrLf)
+      ' a code page, a quoted name holding the delimiter and a doubled quote.
+      Dim wiz As ImportWizardSDK = NewWizard(Of iwiDelim)(Nothing, "a.csv", "Name;Born (d);Amount" & vbCrLf & "Müller;31.12.2019;1.5" & vbCrLf & "Jones;01.02.2020;2" & vbCrLf & """Lee; """"Al"""""";15.03.2021;3" & vbCrLf)
       Design(wiz, Sub(f)
                     Dim d As iwiDelim_frmDesign = CType(f, iwiDelim_frmDesign)
                     GridSet(wiz.m_model.Input, "CodePage", "1252 ANSI - Western European")
@@ -142,8 +142,8 @@ Public Class InputTests
                     GridSet(Field(wiz.m_model.Input, "BORND"), "ConvMethod", "DMY")
                   End Sub)
       Assert.Equal({"NAME", "BORND", "AMOUNT"}, wiz.m_model.Input.Fields.Select(Function(x) x.Name).ToArray)
-      Assert.Equal({"Müller|2019-12-31|1.5", "Jones|2020-02-01|2"}, Preview(wiz))
-      Assert.Equal({"NAME,BORND,AMOUNT", "Müller,2019-12-31,1.5", "Jones,2020-02-01,2"}, Import(wiz))
+      Assert.Equal({"Müller|2019-12-31|1.5", "Jones|2020-02-01|2", "Lee; ""Al""|2021-03-15|3"}, Preview(wiz))
+      Assert.Equal({"NAME,BORND,AMOUNT", "Müller,2019-12-31,1.5", "Jones,2020-02-01,2", "Lee; ""Al"",2021-03-15,3"}, Import(wiz))
 
       ' Fixed width: a record marker, a header marker whose field repeats into the records, and a
       ' discard marker on the rule that drops the line after it, the total line that the record

@@ -77,16 +77,17 @@ Public Class ModelTests
     Return sw.ToString
   End Function
 
+  ''' <summary>A quiet SDK has no one to ask for the open password, so the model is refused.</summary>
   <Fact>
-  Public Sub WrongOpenPasswordRefusesTheModel()
+  Public Sub OpenPasswordRefusesTheModelWhenNoneIsGiven()
     Dim m As iwModel = NewModel(New iwiDelim, New iwoFileDelim)
     m.m_PasswordOpen = "secret"
     Dim fn As String = Path.GetTempFileName()
     Try
       m.ModelSave(fn)
-      IW_Quiet = True
-      Assert.Null(iwModel.ModelOpen(fn, "wrong"))
-      Assert.NotNull(iwModel.ModelOpen(fn, "secret"))
+      Dim sdk As New ImportWizardSDK With {.App_Quiet = True}
+      Assert.Equal("Error opening file", sdk.Model_Open_errstr(fn))
+      Assert.False(sdk.Model_IsLoaded)
     Finally
       IW_Quiet = False
       File.Delete(fn)

@@ -176,17 +176,20 @@ Public Class OfficePdfTests
     End Try
   End Sub
 
-  ''' <summary>The records of table People, read through the DAO stand-in, as "Name|Amount|When".</summary>
-  Private Shared Function ReadAccess(fn As String) As String()
+  ''' <summary>
+  ''' The records of table People as "Name|Amount|When", read from the database file, which the
+  ''' DAO stand-in keeps as an SQLite file.
+  ''' </summary>
+  Friend Shared Function ReadAccess(fn As String, Optional sql As String = "SELECT Name, Amount, [When] FROM People") As String()
     Dim lst As New List(Of String)
-    Dim db As Microsoft.Office.Interop.Access.Dao.Database = New Microsoft.Office.Interop.Access.Dao.DBEngine().OpenDatabase(fn)
-    Dim rs As Microsoft.Office.Interop.Access.Dao.Recordset = db.OpenRecordset("People")
-    Do Until rs.EOF
-      lst.Add(rs.Fields("Name").Value & "|" & rs.Fields("Amount").Value & "|" & CDate(rs.Fields("When").Value).ToString("yyyy-MM-dd HH:mm"))
-      rs.MoveNext()
-    Loop
-    rs.Close()
-    db.Close()
+    Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & fn)
+      cn.Open()
+      Using rdr = New Mono.Data.Sqlite.SqliteCommand(sql, cn).ExecuteReader()
+        Do While rdr.Read
+          lst.Add(String.Join("|", Enumerable.Range(0, rdr.FieldCount).Select(Function(i) If(TypeOf rdr(i) Is Date, CDate(rdr(i)).ToString("yyyy-MM-dd HH:mm"), CStr(rdr(i))))))
+        Loop
+      End Using
+    End Using
     Return lst.ToArray
   End Function
 

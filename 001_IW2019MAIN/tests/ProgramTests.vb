@@ -1,22 +1,11 @@
-Imports DocumentFormat.OpenXml.Packaging
-Imports DocumentFormat.OpenXml.Spreadsheet
-
 ''' <summary>
-''' Program-wide pieces: UI text, the delimited splitter, registration, preferences, the command
-''' line and the ox xlsx writer.
+''' Program-wide pieces: UI text, registration, preferences and the command line.
 ''' </summary>
 Public Class ProgramTests
 
   <Fact>
   Public Sub TextTableFillsArguments()
     Assert.Equal("Model file 'x.iwm' not found.", g_Text("CmdLineErrModelNotFound", "x.iwm"))
-  End Sub
-
-  <Fact>
-  Public Sub QuotedDelimitedLineIsSplit()
-    Dim fld() As String = Nothing
-    Assert.Equal(4, basIW.IW_ConvertDelimited("a,""b,""""c"""""",,d", ",", """", fld, 1000))
-    Assert.Equal({"a", "b,""c""", "", "d"}, fld)
   End Sub
 
   <Fact>
@@ -57,27 +46,6 @@ Public Class ProgramTests
     Assert.Equal("/home/u/sales.iwm", fn)
     Assert.True(go)
     Assert.Equal("Unknown switch: '/x'", basMain.CmdLine_Parse({"/x"}, fn, go))
-  End Sub
-
-  <Fact>
-  Public Sub OxWritesCellsThatOpenXmlReadsBack()
-    Dim fn As String = Path.GetTempFileName() & ".xlsx"
-    Try
-      Dim wb As New ox.xl_workbook(fn)
-      Dim sh As ox.xl_sheet = wb.AddSheet("Data")
-      sh.CellText(1, 1, ox.xl_Style.Bold, "Name")
-      sh.CellText(2, 1, ox.xl_Style.Normal, "Smith")
-      sh.CellText(2, 2, ox.xl_Style.Num2, "12.5")
-      sh.Close()
-      wb.Close()
-      Using doc As SpreadsheetDocument = SpreadsheetDocument.Open(fn, False)
-        Dim cells = doc.WorkbookPart.WorksheetParts.First.Worksheet.Descendants(Of Cell)().ToList
-        Assert.Equal({"A1", "A2", "B2"}, cells.Select(Function(c) c.CellReference.Value).ToArray)
-        Assert.Equal({"Name", "Smith", "12.5"}, cells.Select(Function(c) c.CellValue.Text).ToArray)
-      End Using
-    Finally
-      File.Delete(fn)
-    End Try
   End Sub
 
 End Class

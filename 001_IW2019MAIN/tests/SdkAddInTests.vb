@@ -83,14 +83,7 @@ Public Class SdkAddInTests
       a = New iwAddIn(acc)
       Assert.Equal(0, a.ImportWizardGo(fn, DestTable:="Fruit"))
       a.Close()
-      Dim rs = acc.CurrentDb.OpenRecordset("Fruit")
-      Dim got As New List(Of String)
-      Do Until rs.EOF
-        got.Add(rs.Fields("Name").Value & "=" & rs.Fields("Qty").Value)
-        rs.MoveNext()
-      Loop
-      rs.Close()
-      Assert.Equal({"Apple=3", "Pear=5"}, got)
+      Assert.Equal({"Apple|3", "Pear|5"}, OfficePdfTests.ReadAccess(Path.Combine(dir, "db.accdb"), "SELECT Name, Qty FROM Fruit"))
     Finally
       IW_Quiet = False
       SW_ClientType = SW_ClientTypeEnum.SDK

@@ -30,16 +30,19 @@ Module AddInExample
         Dim acc As New Microsoft.Office.Interop.Access.Application(db)
         rc = Go(New IW2019MAIN.iwAddIn(acc), model, "Imported")
         Console.WriteLine("Access go run returned " & rc & "; table Imported in " & db & ":")
-        Dim rs = acc.CurrentDb().OpenRecordset("Imported")
-        Do Until rs.EOF
-            Dim s As String = " "
-            For i As Integer = 0 To rs.Fields.Count - 1
-                s &= " " & rs.Fields(i).Name & "=" & CStr(rs.Fields(i).Value)
-            Next
-            Console.WriteLine(s)
-            rs.MoveNext()
-        Loop
-        rs.Close()
+        ' The DAO stand-in keeps the database file as an SQLite file.
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & db)
+            cn.Open()
+            Using rdr = New Mono.Data.Sqlite.SqliteCommand("SELECT * FROM Imported", cn).ExecuteReader()
+                Do While rdr.Read()
+                    Dim s As String = " "
+                    For i As Integer = 0 To rdr.FieldCount - 1
+                        s &= " " & rdr.GetName(i) & "=" & CStr(rdr(i))
+                    Next
+                    Console.WriteLine(s)
+                Loop
+            End Using
+        End Using
         Return rc
     End Function
 

@@ -24,7 +24,7 @@ Module SdkExample
                 row += 1
                 Dim s As String = "Row " & row & ":"
                 For i As Integer = 0 To iw.Import_FieldCount() - 1
-                    s &= " " & iw.Import_FieldName(i) & "(" & iw.Import_FieldType(i) & ")=" & CStr(iw.Import_FieldData(i))
+                    s &= " " & iw.Import_FieldName(i) & "(" & iw.Import_FieldType(i) & ")=" & CStr(If(IsDBNull(iw.Import_FieldData(i)), "", iw.Import_FieldData(i)))
                 Next
                 Console.WriteLine(s)
             Loop

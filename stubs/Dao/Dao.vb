@@ -358,7 +358,6 @@ Namespace Global.Microsoft.Office.Interop.Access.Dao
         Private m_Type As Integer
         Private m_Size As Integer
         Private m_Value As Object = DBNull.Value
-        Friend m_rs As Recordset
 
         Friend Sub New(ByVal sName As String, ByVal nType As Integer, Optional ByVal nSize As Integer = 255)
             m_Name = sName
@@ -379,14 +378,9 @@ Namespace Global.Microsoft.Office.Interop.Access.Dao
         End Property
 
         ''' <summary>
-        ''' Set: converted to the field's type (a failed conversion raises, as DAO's type mismatch
-        ''' does). Get: the current record's value, records being read when first asked for.
+        ''' Converted to the field's type (a failed conversion raises, as DAO's type mismatch does).
         ''' </summary>
-        Public Property Value() As Object
-            Get
-                If m_rs IsNot Nothing Then m_rs.Load()
-                Return m_Value
-            End Get
+        Public WriteOnly Property Value() As Object
             Set(ByVal v As Object)
                 If v Is Nothing OrElse IsDBNull(v) Then
                     m_Value = DBNull.Value
@@ -442,17 +436,11 @@ Namespace Global.Microsoft.Office.Interop.Access.Dao
         Private m_db As Database
         Private m_Table As String
         Private m_Fields As Fields
-        Private m_Rows As List(Of Object())
-        Private m_Pos As Integer
-        Private m_Adding As Boolean
 
         Friend Sub New(ByVal db As Database, ByVal tdf As TableDef)
             m_db = db
             m_Table = tdf.Name
             m_Fields = tdf.Fields
-            For Each fld As Field In m_Fields
-                fld.m_rs = Me
-            Next
         End Sub
 
         Public ReadOnly Property Fields() As Fields
@@ -462,7 +450,6 @@ Namespace Global.Microsoft.Office.Interop.Access.Dao
         End Property
 
         Public Sub AddNew()
-            m_Adding = True
             For Each fld As Field In m_Fields
                 fld.SetRaw(DBNull.Value)
             Next
@@ -477,50 +464,9 @@ Namespace Global.Microsoft.Office.Interop.Access.Dao
                 Values.Add(fld.SqlValue)
             Next
             m_db.Run("INSERT INTO [" & m_Table & "] (" & String.Join(", ", Names) & ") VALUES (" & String.Join(", ", Params) & ")", Values.ToArray())
-            m_Adding = False
-        End Sub
-
-        ' EOF and MoveNext are not called by the program; they let a test read the records back.
-
-        Public ReadOnly Property EOF() As Boolean
-            Get
-                Load()
-                Return m_Pos >= m_Rows.Count
-            End Get
-        End Property
-
-        Public Sub MoveNext()
-            Load()
-            m_Pos += 1
-            ShowRow()
         End Sub
 
         Public Sub Close()
-            For Each fld As Field In m_Fields
-                fld.m_rs = Nothing
-            Next
-        End Sub
-
-        ''' <summary>Reads the table's records once, on the first read access outside AddNew.</summary>
-        Friend Sub Load()
-            If m_Rows IsNot Nothing Or m_Adding Then Exit Sub
-            m_Rows = New List(Of Object())
-            Using cmd As SqliteCommand = m_db.NewCommand("SELECT * FROM [" & m_Table & "]", Nothing)
-                Using rdr As SqliteDataReader = cmd.ExecuteReader()
-                    While rdr.Read()
-                        Dim Row(rdr.FieldCount - 1) As Object
-                        rdr.GetValues(Row)
-                        m_Rows.Add(Row)
-                    End While
-                End Using
-            End Using
-            ShowRow()
-        End Sub
-
-        Private Sub ShowRow()
-            For i As Integer = 0 To m_Fields.Count - 1
-                m_Fields(i).SetRaw(If(m_Pos < m_Rows.Count, m_Rows(m_Pos)(i), DBNull.Value))
-            Next
         End Sub
     End Class
 

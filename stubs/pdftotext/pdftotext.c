@@ -1,8 +1,8 @@
 /*
  * Stand-in for the Windows DLLs pdftotext32.dll / pdftotext64.dll declared in
- * 001_IW2019MAIN/src/pdfClass.vb (xpdfOpen, xpdfGetInfo, xpdfGetPageCount, xpdfGetPageText,
- * xpdfClose). Built by build.sh as libpdftotext.so over poppler-glib; IW2019MAIN.exe.config maps
- * both DLL names to it with <dllmap>.
+ * 001_IW2019MAIN/src/pdfClass.vb, the calls the program makes (xpdfOpen, xpdfGetPageCount,
+ * xpdfGetPageText, xpdfClose). Built by build.sh as libpdftotext.so over poppler-glib;
+ * IW2019MAIN.exe.config maps both DLL names to it with <dllmap>.
  *
  * Contract taken from the callers: one document is open at a time (no handle); 0 means success;
  * text goes into the caller's byte buffer as a .NET BinaryReader string (7-bit encoded length, then
@@ -86,30 +86,6 @@ int xpdfOpen(const char *pdf)
 int xpdfGetPageCount(void)
 {
     return g_doc ? poppler_document_get_n_pages(g_doc) : -1;
-}
-
-/* Document information (Title, Author, Subject, Creator, Producer, Pages) as "Name: value" lines. */
-int xpdfGetInfo(unsigned char *buf, int bufSize)
-{
-    const char *names[] = { "Title", "Author", "Subject", "Creator", "Producer" };
-    char *vals[5], *s;
-    int i, rc;
-    if (!g_doc) return 1;
-    vals[0] = poppler_document_get_title(g_doc);
-    vals[1] = poppler_document_get_author(g_doc);
-    vals[2] = poppler_document_get_subject(g_doc);
-    vals[3] = poppler_document_get_creator(g_doc);
-    vals[4] = poppler_document_get_producer(g_doc);
-    GString *out = g_string_new(NULL);
-    for (i = 0; i < 5; i++) {
-        g_string_append_printf(out, "%s: %s\r", names[i], vals[i] ? vals[i] : "");
-        g_free(vals[i]);
-    }
-    g_string_append_printf(out, "Pages: %d", poppler_document_get_n_pages(g_doc));
-    s = g_string_free(out, FALSE);
-    rc = put_string(s, buf, bufSize);
-    g_free(s);
-    return rc;
 }
 
 /*
