@@ -119,7 +119,8 @@ Friend Class frmImportPreview
             .AllowUserToAddRows = False
             .AllowUserToDeleteRows = False
             .ReadOnly = True
-            .RowTemplate.Height = 16
+            ' Under Mono a row 16 pixels high shows no cell text at all; 18 shows it.
+            .RowTemplate.Height = 18
             ' Column 0 holds the row number and columns 1..n hold the fields; dt uses the same
             ' layout, so column indexes map one to one.
             .ColumnCount = m_Import.DataFields.Length + 1
