@@ -413,7 +413,7 @@ Friend Class PropertySpec
                     Dim lst As New ListBox With {.IntegralHeight = False}
                     lst.Items.AddRange(m_Spec.m_ComboValues.ToArray)
                     lst.SelectedItem = value
-                    lst.Height = lst.ItemHeight * Math.Max(1, Math.Min(15, lst.Items.Count)) + 4
+                    lst.Height = lst.ItemHeight * Math.Min(15, lst.Items.Count) + 4
                     Dim picked As Boolean = False
                     AddHandler lst.MouseUp, Sub()
                                                 picked = lst.SelectedItem IsNot Nothing
