@@ -22,16 +22,12 @@ Friend Class clsXls
     End Function
 
     ''' <summary>
-    ''' Opens the file with the program the desktop has for it (the shell on Windows, xdg-open
-    ''' elsewhere); nothing happens where there is none.
+    ''' Opens the file with the program the desktop has for it (basURL.Url_Open); nothing happens
+    ''' where there is none.
     ''' </summary>
     Friend Sub ShellExec(ByVal path As String)
         Try
-            If Environment.OSVersion.Platform = PlatformID.Unix Then
-                Process.Start(New ProcessStartInfo("xdg-open", """" & path & """") With {.UseShellExecute = False})
-            Else
-                Process.Start(New ProcessStartInfo(path) With {.UseShellExecute = True})
-            End If
+            Url_Open(path)
         Catch ex As Exception
         End Try
     End Sub
