@@ -148,4 +148,21 @@ Public Class FileOutputTests
     End Try
   End Sub
 
+  <Fact>
+  Public Sub Excel2007KeepsCharactersBeyondTheBasicPlane()
+    Dim fn As String = Path.GetTempFileName() & ".xlsx"
+    Dim smile As String = "Smile " & ChrW(&HD83D) & ChrW(&HDE00)
+    Try
+      Dim o As New iwoExcel2007 With {.m_OutputFile = fn, .m_TableName = "Sales"}
+      o.TableAction = iwoBase.iwTableActionEnum.Drop
+      Run(o, smile & ",1,2024/01/05" & vbCrLf)
+      Using doc As SpreadsheetDocument = SpreadsheetDocument.Open(fn, False)
+        Dim a2 = doc.WorkbookPart.WorksheetParts.Single.Worksheet.Descendants(Of Cell)().Single(Function(c) c.CellReference.Value = "A2")
+        Assert.Equal(smile, a2.CellValue.Text)
+      End Using
+    Finally
+      File.Delete(fn)
+    End Try
+  End Sub
+
 End Class

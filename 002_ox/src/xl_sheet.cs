@@ -102,7 +102,7 @@ namespace ox {
       // except for U+0009 – CHARACTER TABULATION, U+000A – LINE FEED, and U+000D – CARRIAGE RETURN.
       // #x9 | #xA | #xD | [#x20-#xD7FF] | [#xE000-#xFFFD] | [#x10000-#x10FFFF] 
       
-      text = Regex.Replace(text, @"[^\x09\x0A\x0D\x20-\uD7FF\uE000-\uFFFD\u10000-u10FFFF]", "");
+      text = Regex.Replace(text, @"[^\x09\x0A\x0D\x20-\uD7FF\uE000-\uFFFD\uD800-\uDFFF]|[\uD800-\uDBFF](?![\uDC00-\uDFFF])|(?<![\uD800-\uDBFF])[\uDC00-\uDFFF]", "");
         
       Cell(r, c, s, text);
     }
