@@ -159,8 +159,8 @@ Public Class iwModel
   Friend Function OnImportToString() As String
     Dim acts() As String = {"", "Move file to", "Delete file", "Execute commandline"}
     Dim s As New List(Of String)
-    If m_OnImportFileOk <> 0 Then s.Add(g_Text("frmAutomation_Label1") & ": " & Trim(acts(m_OnImportFileOk) & " " & m_OnImportFileOkArg))
-    If m_OnImportFileWarning <> 0 Then s.Add(g_Text("frmAutomation_Label2") & ": " & Trim(acts(m_OnImportFileWarning) & " " & m_OnImportFileWarningArg))
+    If m_OnImportFileOk <> OnImportAction_Enum.None Then s.Add(g_Text("frmAutomation_Label1") & ": " & Trim(acts(m_OnImportFileOk) & " " & m_OnImportFileOkArg))
+    If m_OnImportFileWarning <> OnImportAction_Enum.None Then s.Add(g_Text("frmAutomation_Label2") & ": " & Trim(acts(m_OnImportFileWarning) & " " & m_OnImportFileWarningArg))
     If m_OnImportFailExecute <> "" Then s.Add(g_Text("frmAutomation_Label3") & ": " & m_OnImportFailExecute)
     If m_OnImportOkExecute <> "" Then s.Add(g_Text("frmAutomation_Label4") & ": " & m_OnImportOkExecute)
     If m_OnImportWarningExecute <> "" Then s.Add(g_Text("frmAutomation_Label5") & ": " & m_OnImportWarningExecute)
