@@ -15,7 +15,7 @@ Public Class DatabaseOutputTests
   ''' Imports the lines ("id,name,amount") into the output with the program's delimited input: a
   ''' Record marker on lines starting with a digit, the id as update key. Returns the messages.
   ''' </summary>
-  Private Shared Function RunImport(output As iwoBase, lines As String, table As iwoBase.iwTableActionEnum,
+  Private Shared Function RunImport(output As iwoBase, lines As String, tableAction As iwoBase.iwTableActionEnum,
                                     Optional rec As iwoBase.iwRecordActionEnum = iwoBase.iwRecordActionEnum.Insert) As String
     Dim fn As String = Path.GetTempFileName()
     File.WriteAllText(fn, lines)
@@ -40,7 +40,7 @@ Public Class DatabaseOutputTests
     m.Input = inp
     m.Output = output
     m.m_LogFile = fn & ".log"
-    output.TableAction = table
+    output.TableAction = tableAction
     output.RecordAction = rec
     Dim sdk As New ImportWizardSDK
     IW_Quiet = True

@@ -49,7 +49,7 @@ Public Class OfficePdfTests
   End Function
 
   Private Shared Function TempDir() As String
-    Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "h10_" & Guid.NewGuid.ToString("N"))).FullName
+    Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "office_" & Guid.NewGuid.ToString("N"))).FullName
   End Function
 
   ''' <summary>An .xlsx with an empty sheet "Notes", then a sheet "Data" of rows of text, numbers and dates (serial numbers in a date format).</summary>

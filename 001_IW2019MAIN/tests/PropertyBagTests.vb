@@ -29,7 +29,7 @@ Public Class PropertyBagTests
     Assert.True(sdk.Model_IsDirty)
 
     Dim input As iwiBase = sdk.m_model.Input
-    SetAndCheck(CType(input, IiwDesignItem).PropertyBag, "Code Page", "1252 ANSI - Western European")
+    SetAndCheck(input.PropertyBag, "Code Page", "1252 ANSI - Western European")
     Assert.Equal(1252, input.CodePage)
 
     Dim fld As iwiBase_Field = Nothing

@@ -74,15 +74,15 @@ Public Class SdkAddInTests
       Dim fn As String = SavedModel(dir)
       Dim xl As New Microsoft.Office.Interop.Excel.Application
       xl.Workbooks.Add()
-      Dim a As New iwAddIn(xl)
-      Assert.Equal(0, a.ImportWizardGo(fn, DestTable:="B2"))
-      a.Close()
+      Dim addin As New iwAddIn(xl)
+      Assert.Equal(0, addin.ImportWizardGo(fn, DestTable:="B2"))
+      addin.Close()
       Assert.Equal({"Name", "Qty", "Apple", "3", "Pear", "5"}, {"B2", "C2", "B3", "C3", "B4", "C4"}.Select(Function(c) CStr(xl.Range(c).Value)))
 
       Dim acc As New Microsoft.Office.Interop.Access.Application(Path.Combine(dir, "db.accdb"))
-      a = New iwAddIn(acc)
-      Assert.Equal(0, a.ImportWizardGo(fn, DestTable:="Fruit"))
-      a.Close()
+      addin = New iwAddIn(acc)
+      Assert.Equal(0, addin.ImportWizardGo(fn, DestTable:="Fruit"))
+      addin.Close()
       Assert.Equal({"Apple|3", "Pear|5"}, OfficePdfTests.ReadAccess(Path.Combine(dir, "db.accdb"), "SELECT Name, Qty FROM Fruit"))
     Finally
       IW_Quiet = False
