@@ -43,7 +43,7 @@ static double median(double *v, int n)
     return v[n / 2];
 }
 
-/* Writes UTF-8 s into buf as a BinaryReader string in Windows-1252: 0, or 2 if buf is too small. */
+/* Writes UTF-8 s into buf as a BinaryReader string in Windows-1252: 0, 2 if buf is too small, 3 if the text can't be converted. */
 static int put_string(const char *s, unsigned char *buf, int bufSize)
 {
     gsize n = 0, v;
