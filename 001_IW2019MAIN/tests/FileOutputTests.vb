@@ -135,30 +135,15 @@ Public Class FileOutputTests
     Try
       Dim o As New iwoExcel2007 With {.m_OutputFile = fn, .m_TableName = "Sales"}
       o.TableAction = iwoBase.iwTableActionEnum.Drop
-      Run(o)
+      Dim smile As String = "Smile " & ChrW(&HD83D) & ChrW(&HDE00)
+      Run(o, Lines & smile & ",1,2024/01/05" & vbCrLf)
       Using doc As SpreadsheetDocument = SpreadsheetDocument.Open(fn, False)
         Assert.Equal("Sales", doc.WorkbookPart.Workbook.Descendants(Of Sheet)().Single.Name.Value)
         Dim cells = doc.WorkbookPart.WorksheetParts.Single.Worksheet.Descendants(Of Cell)()
         Assert.Equal({"A1=Name", "B1=Amount", "C1=Day", "A2=Smith", "B2=12.5", "C2=" & New Date(2024, 1, 5).ToOADate, _
-                      "A3=Jones & Co, A", "B3=1234.5", "C3=" & New Date(2023, 12, 31).ToOADate, "A4=", "B4=-3"}, _
+                      "A3=Jones & Co, A", "B3=1234.5", "C3=" & New Date(2023, 12, 31).ToOADate, "A4=", "B4=-3", _
+                      "A5=" & smile, "B5=1", "C5=" & New Date(2024, 1, 5).ToOADate}, _
                      cells.Select(Function(c) c.CellReference.Value & "=" & c.CellValue.Text))
-      End Using
-    Finally
-      File.Delete(fn)
-    End Try
-  End Sub
-
-  <Fact>
-  Public Sub Excel2007KeepsCharactersBeyondTheBasicPlane()
-    Dim fn As String = Path.GetTempFileName() & ".xlsx"
-    Dim smile As String = "Smile " & ChrW(&HD83D) & ChrW(&HDE00)
-    Try
-      Dim o As New iwoExcel2007 With {.m_OutputFile = fn, .m_TableName = "Sales"}
-      o.TableAction = iwoBase.iwTableActionEnum.Drop
-      Run(o, smile & ",1,2024/01/05" & vbCrLf)
-      Using doc As SpreadsheetDocument = SpreadsheetDocument.Open(fn, False)
-        Dim a2 = doc.WorkbookPart.WorksheetParts.Single.Worksheet.Descendants(Of Cell)().Single(Function(c) c.CellReference.Value = "A2")
-        Assert.Equal(smile, a2.CellValue.Text)
       End Using
     Finally
       File.Delete(fn)
