@@ -18,7 +18,8 @@ Module basHTML
                     rtn = rtn + Mid(s, fromstart, lessthan - fromstart)
                     fromstart = greaterthan + 1
                 Else
-                    fromstart = Len(s)
+                    rtn = rtn + Mid(s, fromstart)
+                    lessthan = 0
                 End If
             Else
                 rtn = rtn + Mid(s, fromstart)
@@ -58,6 +59,7 @@ Module basHTML
             End If
             p = p - 1
         Loop
+        If p < 1 Then Return ""
         q = InStr(p, s, ">")
         ' The tag is returned only if its ">" lies at or after pos. Example: s = "x<b>y" and pos =
         ' 3 give "<b>".

@@ -179,10 +179,11 @@ Public Class InputTests
   <Fact>
   Public Sub HtmlXmlAndWholeFileModelsFromTheirDialogsPreviewAndImport()
     Try
-      ' HTML: the table picked in the tree, field names from its first row, then a second table.
+      ' HTML: the table picked in the tree, field names from its first row, then a second table
+      ' whose cell holds a "<" that opens no tag.
       Dim wiz As ImportWizardSDK = NewWizard(Of iwiHtml)(Nothing, "t.html", "<html><body><p>x</p><table border=1><tr><th>Name</th><th>Born</th></tr>" &
                                              "<tr><td>Smith</td><td><b>2019-12-31</b></td></tr>" & vbCrLf & "<tr><td>Jones</td><td>2020-02-01</td></tr></table>" &
-                                             "<table><tr><td>Brown</td><td>2021-03-04</td></tr></table></body></html>")
+                                             "<table><tr><td>Brown <3</td><td>2021-03-04</td></tr></table></body></html>")
       Design(wiz, Sub(f)
                     Dim d As iwiHtml_frmDesign = CType(f, iwiHtml_frmDesign)
                     Assert.Equal("Name", d.DataGridPreview.Item(0, 0))
@@ -192,8 +193,8 @@ Public Class InputTests
                     GridSet(Field(wiz.m_model.Input, "Born"), "ConvType", "Date")
                     GridSet(Field(wiz.m_model.Input, "Born"), "ConvMethod", "YMD")
                   End Sub)
-      Assert.Equal({"Smith|2019-12-31", "Jones|2020-02-01", "Brown|2021-03-04"}, Preview(wiz))
-      Assert.Equal({"Name,Born", "Smith,2019-12-31", "Jones,2020-02-01", "Brown,2021-03-04"}, Import(wiz))
+      Assert.Equal({"Smith|2019-12-31", "Jones|2020-02-01", "Brown <3|2021-03-04"}, Preview(wiz))
+      Assert.Equal({"Name,Born", "Smith,2019-12-31", "Jones,2020-02-01", "Brown <3,2021-03-04"}, Import(wiz))
 
       ' XML: the record element picked in the tree gives the fields; the record element's own
       ' field is deleted in the model tree.
