@@ -34,24 +34,26 @@ Module basODBC
         ' Only system DSNs under HKEY_LOCAL_MACHINE are read. A missing key gives Nothing here,
         ' while GetDsnArrayList returns an empty list.
         Dim RegSoftKey As String = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
-        Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(RegSoftKey)
-        If key Is Nothing Then Return Nothing
-        Return key.GetValueNames
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(RegSoftKey)
+            If key Is Nothing Then Return Nothing
+            Return key.GetValueNames
+        End Using
     End Function
 
     Friend Function GetDsnArrayList() As ArrayList
         GetDsnArrayList = New ArrayList
         Dim RegSoftKey As String = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
-        Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(RegSoftKey)
-        If key Is Nothing Then Return GetDsnArrayList
-        Dim datasource As String
-        For Each datasource In key.GetValueNames
-            ' Each item is a two-element array: the DSN name and the registry value stored for it.
-            Dim s(1) As String
-            s(0) = datasource
-            s(1) = key.GetValue(datasource)
-            GetDsnArrayList.Add(s)
-        Next
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(RegSoftKey)
+            If key Is Nothing Then Return GetDsnArrayList
+            Dim datasource As String
+            For Each datasource In key.GetValueNames
+                ' Each item is a two-element array: the DSN name and the registry value stored for it.
+                Dim s(1) As String
+                s(0) = datasource
+                s(1) = key.GetValue(datasource)
+                GetDsnArrayList.Add(s)
+            Next
+        End Using
 
     End Function
 
