@@ -74,7 +74,11 @@ Module basREG
             REGKEY = REG_GetKeyParent(hRoot)
             REGKEY = REGKEY.OpenSubKey(strPath)
             If Not REGKEY Is Nothing Then
-                strReturnValue = CStr(REGKEY.GetValue(strValue, DefaultValue))
+                Try
+                    strReturnValue = CStr(REGKEY.GetValue(strValue, DefaultValue))
+                Finally
+                    REGKEY.Close()
+                End Try
             End If
         Catch ex As System.Exception
         End Try
@@ -86,7 +90,7 @@ Module basREG
     ''' LOCAL_MACHINE, returns False instead of throwing.
     ''' </summary>
     Friend Function REG_SetString(ByVal hRoot As HKey, ByVal strPath As String, ByVal strValue As String, ByVal strdata As String) As Boolean
-        Dim REGKEY As Microsoft.Win32.RegistryKey
+        Dim REGKEY As Microsoft.Win32.RegistryKey = Nothing
         Dim REGBASE As Microsoft.Win32.RegistryKey
         Try
             REGBASE = REG_GetKeyParent(hRoot)
@@ -101,6 +105,8 @@ Module basREG
             REG_SetString = True
         Catch ex As System.Exception
             REG_SetString = False
+        Finally
+            If REGKEY IsNot Nothing Then REGKEY.Close()
         End Try
     End Function
     ''' <summary>
