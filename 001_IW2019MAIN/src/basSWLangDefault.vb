@@ -370,7 +370,7 @@ Module basSWLangDefault
         h.Add("frmMain_cmdWhereEdit_ToolTip", "Edit Filter")
         h.Add("frmMain_cmdViewTable_ToolTip", "View Output Table")
         h.Add("frmMain_barViewTable_ToolTip", "View output table")
-        h.Add("frmMain_cmdAutomation_ToolTip", "Edit Filter")
+        h.Add("frmMain_cmdAutomation_ToolTip", "Edit Automation")
 
         h.Add("frmMain_lblOutput", "Output")
 
