@@ -222,6 +222,7 @@ Module basTools
     Next i
     'Step 3. Assign value
     arr(idxj) = arri
+    Return True
   End Function
 
   'DESCRIPTION:   GetFilePart: returns a part of the filename P=path, F=name, E=extension
@@ -300,9 +301,9 @@ Module basTools
             delim_un += ","
           Case "NONE"
             delim_un &= ""
-          Case "DBLQUOTE", "{DQUOTE}"
+          Case "DBLQUOTE", "DQUOTE"
             delim_un += """"
-          Case "SGLQUOTE", "{SQUOTE}"
+          Case "SGLQUOTE", "SQUOTE"
             delim_un += "'"
           Case "COLON"
             delim_un += ":"
