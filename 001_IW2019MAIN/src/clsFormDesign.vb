@@ -24,8 +24,8 @@ Friend Shared Sub ToolBar_Setup(ByRef toolbar As System.Windows.Forms.ToolBar, B
 
     Next
 
-    ' Each call attaches another ButtonClick handler, so one callback runs once per setup call on
-    ' the same toolbar.
+    ' A handler attached by an earlier call is detached first, so one click runs its callback once.
+    RemoveHandler toolbar.ButtonClick, AddressOf ToolBar_ButtonClickEventHandler
     AddHandler toolbar.ButtonClick, AddressOf ToolBar_ButtonClickEventHandler
 
 End Sub
