@@ -39,16 +39,16 @@
         Dim fname As String
         Dim tmp As String
         fname = m_AppPath & "\langs\language.txt"
-        tmp = Trim(255)
+        tmp = ""
 
-        Dim lcode As Integer = 0
-        lcode = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\International", "LocaleName", Nothing)
-        tmp = tmp & Chr(Len(Format(lcode, ".000")))
+        Dim lcode As String = ""
+        lcode = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\International", "LocaleName", Nothing))
+        tmp = tmp & Trim(lcode)
 
 
         fname = m_AppPath & "\" & tmp & "\language.txt"
-        ' If there is no folder for this locale, the eng folder is used.
-        If Not System.IO.File.Exists(fname) Then fname = m_AppPath & "\eng\language.txt"
+        ' If there is no folder for this locale, the langs file is used.
+        If Not System.IO.File.Exists(fname) Then fname = m_AppPath & "\langs\language.txt"
 
         DebugMSG("Using language: " + fname)
 

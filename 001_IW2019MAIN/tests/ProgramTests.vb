@@ -3,9 +3,23 @@
 ''' </summary>
 Public Class ProgramTests
 
+  ''' <summary>
+  ''' The English table, and the language file langs\language.txt beside the program when one is
+  ''' installed, with no folder for the locale.
+  ''' </summary>
   <Fact>
   Public Sub TextTableFillsArguments()
     Assert.Equal("Model file 'x.iwm' not found.", g_Text("CmdLineErrModelNotFound", "x.iwm"))
+    Dim dir As String = Path.Combine(Windows.Forms.Application.StartupPath, "langs")
+    Directory.CreateDirectory(dir)
+    Try
+      File.WriteAllText(Path.Combine(dir, "language.txt"), "CmdLineErrModelNotFound" & vbTab & "Modell '%1%' fehlt." & vbLf)
+      SW_LangLoad()
+      Assert.Equal("Modell 'x.iwm' fehlt.", g_Text("CmdLineErrModelNotFound", "x.iwm"))
+    Finally
+      Directory.Delete(dir, True)
+      SW_LangLoad()
+    End Try
   End Sub
 
   <Fact>
