@@ -398,11 +398,12 @@ Partial Friend Class frmEditFormula
     Private m_dt2 As DataTable
 
     Private Sub FieldGrid_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FieldGrid.DoubleClick
-        Formula_InsertText(m_dt.Rows(FieldGrid.CurrentCell.RowNumber)(0))
+        Formula_InsertText(DirectCast(FieldGrid.DataSource, DataView)(FieldGrid.CurrentCell.RowNumber)(0))
     End Sub
 
     Private Sub DataGrid2_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid2.DoubleClick
-        Formula_InsertText(m_dt2.Rows(DataGrid2.CurrentCell.RowNumber)(0))
+        Dim r As Integer = DataGrid2.CurrentCell.RowNumber
+        If r < m_dt2.DefaultView.Count Then Formula_InsertText(m_dt2.DefaultView(r)(0))
     End Sub
 
     ''' <summary>
