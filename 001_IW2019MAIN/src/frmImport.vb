@@ -276,7 +276,7 @@ Friend Class frmImport
 			t = t & g_Text("frmImport_progressSpeed", String.Format("{0:N0}", p(0) / p(5))) & vbCrLf
 			t = t & g_Text("frmImport_progressElapsedTime") & " " & hms(p(5)) & vbCrLf
 			
-			If p(3) <= 1 Then
+			If p(4) <= 1 Then
 				lblTop.Text = ""
 				' Remaining time is the elapsed time scaled by the part still left. Example: 25%
 				' done after 60 s gives 75 / 25 * 60 = 180 s.
