@@ -864,7 +864,7 @@ Friend Class frmMain
 	' Status bar
 	
     Private Sub StatusBar_Clear()
-        If StatusBar1.Panels.Count > 0 Then StatusBar1.Panels.Item(1).Text = ""
+        If StatusBar1.Panels.Count > 0 Then StatusBar1.Panels.Item(0).Text = ""
     End Sub
 
 	' ---------------------------------------------------------------------------------------------------------------
@@ -877,6 +877,7 @@ Friend Class frmMain
         Dim new_f As New frmAutomation
         new_f.m_model = impwiz.m_model
         new_f.ShowDialog(Me)
+        new_f.Dispose()
 
         ' If the code changed, change it
         Dim str As String = impwiz.m_model.OnImportToString()
