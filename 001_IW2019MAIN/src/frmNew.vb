@@ -42,11 +42,11 @@ Partial Friend Class frmNew
         a = Replace(a, vbCrLf, vbLf)
         a = Replace(a, vbLf, vbCrLf)
         Dim I, nullsLen As Integer
-        Dim b As Byte
+        Dim b As Integer
         Dim ext As String
         nullsLen = Len(a)
         For I = nullsLen To 1 Step -1
-            b = Asc(Mid(a, I, 1))
+            b = AscW(Mid(a, I, 1))
             ' Control characters other than CR and LF are shown as "~" so binary content does not
             ' garble the preview. The length stays the same.
             If b < 32 And b <> 10 And b <> 13 Then
