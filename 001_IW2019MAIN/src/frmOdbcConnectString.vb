@@ -410,9 +410,15 @@ Partial Friend Class frmOdbcConnectString
 				success = True
 				status = "Connection Status: OK"
 				Try
-					Dim db_schema As DataTable
-					db_schema = CObj(db).GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, New Object(){Nothing, Nothing, Nothing, "TABLE"})
-					status = status & vbCrLf & "Database contains " & db_schema.Rows.Count & " table(s)"
+					Dim db_schema As ADODB.Recordset
+					db_schema = db.OpenSchema(ADODB.SchemaEnum.adSchemaTables, New Object(){Nothing, Nothing, Nothing, "TABLE"})
+					Dim tableCount As Integer = 0
+					Do While Not db_schema.EOF
+						tableCount = tableCount + 1
+						db_schema.MoveNext()
+					Loop
+					db_schema.Close()
+					status = status & vbCrLf & "Database contains " & tableCount & " table(s)"
 				Catch ex As Exception
 					status = status & vbCrLf & "But unable to determine number of table(s), message=" & ex.Message
 				End Try
