@@ -466,11 +466,16 @@ Public MustInherit Class iwoBaseDb : Inherits iwoBase
 
     Dim cmd As IDbCommand = NewCommand()
     cmd.Connection = NewConnection()
-    cmd.Connection.Open()
-    cmd.CommandText = sql
-    ' Uses its own connection, not m_con. CloseConnection closes that connection when the reader
-    ' is closed.
-    Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      cmd.Connection.Open()
+      cmd.CommandText = sql
+      ' Uses its own connection, not m_con. CloseConnection closes that connection when the reader
+      ' is closed.
+      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cmd.Connection.Dispose()
+      Throw
+    End Try
 
   End Function
 
