@@ -266,9 +266,11 @@ Friend MustInherit Class iwiBase_Import
 
     Catch ex As Exception
       ' m_ImportRunning is only set after ImportInit_Local returns, so an exception earlier in
-      ' initialisation is not reported and the function returns False.
+      ' initialisation is only logged and the function returns False.
       If m_ImportRunning Then
         UnhandledException(2, ex)
+      Else
+        Log_Message(g_Text("errUnhandled") & " " & ex.ToString)
       End If
     End Try
 
@@ -976,7 +978,7 @@ NextFile:
       Dim ps As Char
       For pf = 0 To l - 2
         ps = dateformat.Chars(pf)
-        If InStr(ps, "YMDHNSX") < 0 Then 'new, illegal character
+        If InStr("YMDHNSX", ps) = 0 Then 'new, illegal character
           f = True
           Exit For
         ElseIf ps = dateformat.Chars(pf + 1) And (ps <> "X") Then
