@@ -143,9 +143,9 @@ Partial Public MustInherit Class iwiBase_Marker
           If Not MatchString(fieldValue.ToString(), li) Then Return False
         Else
           If i_ssLineNoRepeat(li) <= 0 Then
-            If lineno + 1 <> i_ssLineNo(li) Then Return False
+            If lineno + li + 1 <> i_ssLineNo(li) Then Return False
           Else
-            If (lineno + 1 - i_ssLineNo(li)) Mod i_ssLineNoRepeat(li) <> 0 Then Return False
+            If (lineno + li + 1 - i_ssLineNo(li)) Mod i_ssLineNoRepeat(li) <> 0 Then Return False
           End If
         End If
       Next
@@ -189,7 +189,7 @@ Partial Public MustInherit Class iwiBase_Marker
         Case "#"c
           If textChar < "0" Or textChar > "9" Then Return False
         Case "_"c
-          If textChar <> " " Then Return False
+          If pos <= Len(s) And textChar <> " " Then Return False
         Case "@"c
           If (textChar < "A" Or textChar > "Z") And (textChar < "a" Or textChar > "z") Then Return False
         Case Else
