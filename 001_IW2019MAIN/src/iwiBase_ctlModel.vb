@@ -263,6 +263,7 @@ Partial Friend Class iwiBase_ctlModel
         If TypeOf DesignItem Is iwiBase_Field Then
             DirectCast(DesignItem, iwiBase_Field).m_impwiz = m_impwiz
         End If
+        RemoveHandler DesignItem.PropertyValueChanged, AddressOf txtModel_PropertyValueChangedEventHandler
         AddHandler DesignItem.PropertyValueChanged, AddressOf txtModel_PropertyValueChangedEventHandler
         Dim rootnode As TreeNode
         If TabMarker.SelectedIndex <> 1 Then
@@ -309,6 +310,7 @@ Partial Friend Class iwiBase_ctlModel
         If node Is Nothing Then Exit Sub
         If TypeOf node.Tag Is IiwDesignItem Then
             node.Text = DirectCast(node.Tag, IiwDesignItem).TreeNodeCaption
+            If node Is txtModel_NodeModel Then node.Text &= "                 "
         End If
     End Sub
 
@@ -393,7 +395,7 @@ Partial Friend Class iwiBase_ctlModel
         Dim pos As TreeNode = txtModel.GetNodeAt(txtModel.PointToClient(New System.Drawing.Point(e.X, e.Y)))
         ' A move is allowed only onto a node whose Tag has exactly the same runtime type as the
         ' dragged node's Tag.
-        If pos.Tag.GetType Is txtModel.SelectedNode.Tag.GetType Then
+        If pos IsNot Nothing AndAlso pos.Tag.GetType Is txtModel.SelectedNode.Tag.GetType Then
             e.Effect = DragDropEffects.Move
         Else
             e.Effect = DragDropEffects.None
@@ -404,7 +406,7 @@ Partial Friend Class iwiBase_ctlModel
         ' Check that the Node being dragged is being moved to a valid location
         Dim dropNode As TreeNode = txtModel.SelectedNode
         Dim targetNode As TreeNode = txtModel.GetNodeAt(txtModel.PointToClient(New System.Drawing.Point(e.X, e.Y)))
-        If dropNode Is targetNode Then Exit Sub
+        If dropNode Is targetNode OrElse targetNode Is Nothing Then Exit Sub
         ' Stays 0 when the two nodes have different parents, so a node dropped into another group
         ' lands above the target.
         Dim deltaindex As Integer 'on top/below of targetNode ?
