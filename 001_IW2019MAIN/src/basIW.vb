@@ -16,8 +16,8 @@ Friend Module basIW
                                                                           Return r
                                                                       End Function
         If Not iwiDelim_Feeder.ConvertDelimited2(rd, delim, textQual, fld, max) Then fld = New String() {} : Return 0
-        ' fld(0) is the raw line, and a line with fewer than max fields ends in one Nothing entry.
-        fld = fld.Skip(1).TakeWhile(Function(f) f IsNot Nothing).ToArray()
+        ' fld(0) is the raw line.
+        fld = fld.Skip(1).ToArray()
         Return fld.Length
     End Function
 

@@ -95,12 +95,16 @@ Partial Friend Class iwiDelim_Feeder
 	
 	Friend Sub Designer_GuessDelim(ByVal filename As String, ByRef delim As String, ByRef textqual As String)
 		Dim iwf As iwFile = iwFile.Open(filename, m_iwiDelim.m_NewLineDelim_FR, m_iwiDelim.m_CodePage, m_iwiDelim.m_FirstCharOffset, m_iwiDelim.m_LineLength, False)
+		If iwf Is Nothing Then Return
 		
 		Dim line(2) As String
-		For i As Integer = 0 To 2
-			line(i) = iwf.ReadLine
-		Next i
-        iwf.Close()
+		Try
+			For i As Integer = 0 To 2
+				line(i) = iwf.ReadLine
+			Next i
+		Finally
+			iwf.Close()
+		End Try
 		' The first candidate in this list order wins. If none matches, delim is left unchanged,
 		' and textqual is never set.
 		Dim DelimiterCandidates() As String = New String() {"{TAB}", "{COMMA}", "{SPACE}", ";", ":"}
@@ -239,7 +243,7 @@ Partial Friend Class iwiDelim_Feeder
             End If
             ' Once fieldcountmax fields are filled, the rest of the line is ignored.
             If fieldcount >= fieldcountmax Then Exit Do
-            fieldcount = fieldcount + 1
+            If nStart <> 0 Then fieldcount = fieldcount + 1
         Loop Until nStart = 0
         If fieldcount > 0 Then
             ReDim Preserve fld(fieldcount)
