@@ -57,9 +57,12 @@ Friend Class iwiFixed_Feeder : Inherits iwiBase_Feeder
 					' The file is closed right after Design_BufOpen, so the designer works only
 					' with what that call loaded.
 					m_iwFile.Close()
+					m_iwFile = Nothing
 				End If
 				Return True
 			Catch ex As Exception
+				CloseFile()
+				m_ErrorMessageDelegate(g_Text("warnFileOpen", filename) & " " & ex.Message)
 				Return False
 			End Try
 		End With
@@ -117,8 +120,8 @@ Friend Class iwiFixed_Feeder : Inherits iwiBase_Feeder
 	' IsFileOpen -- base override
 	Friend Overrides Function IsFileOpen() As Boolean
 		With Me
-			' Only the text file is checked, because the PDF path never sets m_iwFile.
-			Return m_iwFile IsNot Nothing
+			' The PDF path never sets m_iwFile, so the PDF object is checked as well.
+			Return m_iwFile IsNot Nothing OrElse pdf_class IsNot Nothing
 		End With
 	End Function	' IsFileOpen
 
@@ -209,7 +212,7 @@ Friend Class iwiFixed_Feeder : Inherits iwiBase_Feeder
 		With Me
 
 			' return result
-			If m_iwFile Is Nothing Then Return 0
+			If m_iwFile Is Nothing OrElse m_iwFile.Length = 0 Then Return 0
 			' For example, Position 2500 of Length 10000 gives 25.
 			Return 100 * m_iwFile.Position / m_iwFile.Length
 
