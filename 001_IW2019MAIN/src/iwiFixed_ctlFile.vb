@@ -366,6 +366,7 @@ Partial Friend Class iwiFixed_ctlFile
         Dim row As Integer
         Dim yto As Integer
         Dim hl As HighlightStruct
+        Dim br As System.Drawing.SolidBrush
 
         'First, check and reload HighLight Data
         If m_IsDirty Then
@@ -387,23 +388,27 @@ Partial Friend Class iwiFixed_ctlFile
         If Not (yto < m_lines.Length) Then
             yto = m_lines.Length - 1
             'dy+3=visible rows of border display
-            DrawHighLight(gr, New System.Drawing.SolidBrush(System.Drawing.Color.Gray), _
+            br = New System.Drawing.SolidBrush(System.Drawing.Color.Gray)
+            DrawHighLight(gr, br, _
                           m_x - 1, yto + 1, m_xsize + 1, 2 * m_ysize)
+            br.Dispose()
         End If
 
         'Draw Highlights
         For Each hl In m_Highlights
+            br = New System.Drawing.SolidBrush(hl.Color)
             Select Case hl.Type
                 Case HighlightTypeEnum.Field
-                    DrawHighLightField(gr, New System.Drawing.SolidBrush(hl.Color), hl.Left, hl.Top, _
+                    DrawHighLightField(gr, br, hl.Left, hl.Top, _
                                        hl.Width, hl.Height)
                 Case HighlightTypeEnum.FieldM
-                    DrawHighLightFieldM(gr, New System.Drawing.SolidBrush(hl.Color), hl.Left, hl.Top, _
+                    DrawHighLightFieldM(gr, br, hl.Left, hl.Top, _
                                        hl.Width, hl.Height)
                 Case Else
-                    DrawHighLight(gr, New System.Drawing.SolidBrush(hl.Color), hl.Left, hl.Top, _
+                    DrawHighLight(gr, br, hl.Left, hl.Top, _
                                    hl.Width, hl.Height)
             End Select
+            br.Dispose()
         Next hl
 
         'Loop through rows
@@ -528,6 +533,7 @@ Partial Friend Class iwiFixed_ctlFile
             m_xoff = (size4.Width - 4 * m_dx) / 2
 
             m_dy = m_FileFont.GetHeight(gr)
+            gr.Dispose()
             m_yoff = 0
             ' Every layout size is in units of m_dx and m_dy, so a font change relays out the
             ' control.
