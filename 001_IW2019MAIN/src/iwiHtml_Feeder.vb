@@ -325,7 +325,7 @@ Friend Class iwiHtml_Feeder
     End Property
 
     Friend Sub LoadFile(ByRef fn As String)
-        On Error Resume Next
+        On Error GoTo 0
         '
         'General variables
         '--------
@@ -599,7 +599,7 @@ Friend Class iwiHtml_Feeder
         ' --------     CONVERT <TH/TD tags in <TR> row to start pointers of fields, ---------
         ' --------     update length (TagLen), pointers (TagLpos) outside of  this function       "
         '
-        Do While EndCellPos(str_ucase, pbeg, pend - 1, TagPbeg, TagPend) And fldcnt <= NR_fldcntmax
+        Do While EndCellPos(str_ucase, pbeg, pend - 1, TagPbeg, TagPend) And fldcnt < NR_fldcntmax
             ' Check whether this field is the rowspan continuation of other, e.g. previous field
             '
             While NR_rowspan(fldcnt) > 0
@@ -648,6 +648,7 @@ Friend Class iwiHtml_Feeder
                 End If
             Next __i
             fldcnt = fldcnt + __colspan
+            If fldcnt > NR_fldcntmax Then fldcnt = NR_fldcntmax
             pbeg = TagPend + 1
             tbl_NextRow2 = True
 
