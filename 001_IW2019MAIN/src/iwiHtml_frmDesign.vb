@@ -132,6 +132,8 @@ Partial Friend Class iwiHtml_frmDesign : Inherits System.Windows.Forms.Form
 
     Private Sub cmdBuild_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBuild.Click
 
+        If (TreeView1.SelectedNode Is Nothing) Then Exit Sub
+        If Not (TypeOf TreeView1.SelectedNode.Tag Is iwiHtml_Feeder.IWImportHTMLtbl_type) Then Exit Sub
         Dim tbl As iwiHtml_Feeder.IWImportHTMLtbl_type = TreeView1.SelectedNode.Tag
         ' This index decides which table the load reads.
         m_iwi.m_HTMLTableNo = tbl.Index
