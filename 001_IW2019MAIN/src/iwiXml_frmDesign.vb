@@ -243,6 +243,7 @@ Friend Class iwiXml_frmDesign
         nod2 = nod.FirstNode
 
         If nod2 Is Nothing Then
+            If nod Is rootnod Then Return Nothing
             nod2 = nod.NextNode
             If nod2 Is Nothing Then
                 Dim parent = nod
