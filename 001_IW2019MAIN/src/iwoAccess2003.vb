@@ -435,10 +435,10 @@ L0:
             ' The SQL is built from m_sqlUpdatePart in a fixed order: one SET part per export
             ' field, then one WHERE/AND part per key field, then the empty terminator. Values are
             ' appended between the parts.
-            Temp = Temp & m_sqlUpdatePart(i) & FormatExportField(m_iwo.m_ExportFields(i).TblColumn)
+            Temp = Temp & m_sqlUpdatePart(i) & FormatExportField(i)
         Next i
         For i = 0 To m_iwo.m_UpdFieldCount - 1
-            TmpVal = FormatExportField(m_iwo.m_UpdFields(i).TblColumn)
+            TmpVal = FormatExportField(Array.IndexOf(m_iwo.m_ExportFields, m_iwo.m_UpdFields(i)))
             ' A null key is written as IS NULL, because a comparison with = NULL never matches a
             ' row in SQL.
             If TmpVal = "NULL" Then
@@ -450,6 +450,7 @@ L0:
         ' After the loop i equals m_UpdFieldCount, so this appends the empty terminator stored
         ' after the last criterion.
         Temp = Temp & m_sqlUpdatePart(m_iwo.m_ExportFieldCount + i)
+        If DidError Then Return False
         m_db.Execute(Temp)
         ' A key that matches no row returns False rather than raising an error.
         Return m_db.RecordsAffected >= 1
@@ -539,7 +540,8 @@ L0:
         Return Temp
         
 L0:
-        ' Any formatting error writes NULL into the statement instead of stopping the update.
+        ' Any formatting error is passed on to the caller instead of being written into the statement.
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         Return "NULL"
     End Function
     
