@@ -567,10 +567,10 @@ Err_Trap:
 
         s = ""
         For i = 0 To m_iwo.m_ExportFieldCount - 1
-            s = s & m_sqlUpdatePart(i) & FormatExportField(m_iwo.m_ExportFields(i).TblColumn)
+            s = s & m_sqlUpdatePart(i) & FormatExportField(i)
         Next
         For i = 0 To m_iwo.m_UpdFieldCount - 1
-            x2 = FormatExportField(m_iwo.m_UpdFields(i).TblColumn)
+            x2 = FormatExportField(Array.IndexOf(m_iwo.m_ExportFields, m_iwo.m_UpdFields(i)))
             ' A key equal to NULL must be matched with IS NULL, because "= NULL" matches no row in
             ' SQL.
             If (x2 = "NULL") Then

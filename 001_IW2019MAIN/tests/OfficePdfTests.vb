@@ -140,7 +140,7 @@ Public Class OfficePdfTests
   ''' <summary>
   ''' Both Access engines (2007 as iwoAccess picks it with DAO 12 present, 2003 as it picks it
   ''' without): drop creates the table, append adds to it, update rewrites the keyed records (dates
-  ''' as SQL literals), drop replaces the table.
+  ''' as SQL literals, its fields in another order than the table's columns), drop replaces the table.
   ''' </summary>
   <Fact>
   Public Sub AccessOutputCreatesAppendsUpdatesAndDrops()
@@ -158,8 +158,10 @@ Public Class OfficePdfTests
                    acc.m_TableName = "People"
                    acc.TableAction = action
                    acc.RecordAction = rec
-                   Dim m As iwModel = NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, acc, file, "Name:1", "Amount:2:N", "When:3:D")
-                   m.Input.Fields(0).m_UpdateKey = True
+                   Dim m As iwModel = If(rec = iwoBase.iwRecordActionEnum.Update,
+                     NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, acc, file, "Amount:2:N", "When:3:D", "Name:1"),
+                     NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, acc, file, "Name:1", "Amount:2:N", "When:3:D"))
+                   m.Input.Fields.First(Function(x) x.Name = "Name").m_UpdateKey = True
                    Run(m)
                  End Sub
         go(iwoBase.iwTableActionEnum.Drop, iwoBase.iwRecordActionEnum.Insert, src)
