@@ -325,12 +325,12 @@
     End Function
 
     ''' <summary>
-    ''' A quiet import returns False here, so without a user to ask the table is not dropped. Only
+    ''' A quiet import returns False for ConfirmDrop, so without a user to ask the table is not dropped. Only
     ''' ConfirmDrop prompts; every other action returns True.
     ''' </summary>
     Friend Function ConfirmDrop() As Boolean
         If Not m_import Is Nothing Then
-            If m_import.m_ImportQuiet Then Return False
+            If m_import.m_ImportQuiet AndAlso m_TableAction = iwTableActionEnum.ConfirmDrop Then Return False
         End If
 
         If m_TableAction = iwTableActionEnum.ConfirmDrop Then
@@ -420,7 +420,7 @@
         m_ExportFieldCount = 0
 
         'convert field array to list
-        ReDim Preserve m_ExportFields(name_count + 1)
+        ReDim Preserve m_ExportFields(m_Fields.Length)
         For Each fld In m_Fields
             fld.Skip = True
             If Not fld.Name Is Nothing Then
