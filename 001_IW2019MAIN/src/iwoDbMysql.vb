@@ -213,7 +213,7 @@ Imports MySqlConnector
   ''' resets the combo list and shows the message.
   ''' </summary>
   Private Function GetSqlArray(ByVal sql As String, ByVal colno As Integer, ByVal skipdb As Boolean) As String()
-    Dim connection As MySqlConnection
+    Dim connection As MySqlConnection = Nothing
     Dim command As MySqlCommand
     Dim myReader As MySqlDataReader = Nothing
     Dim list As New ArrayList
@@ -230,6 +230,9 @@ Imports MySqlConnector
     Finally
       If myReader IsNot Nothing Then
         myReader.Close()
+      End If
+      If connection IsNot Nothing Then
+        connection.Dispose()
       End If
     End Try
     Return DirectCast(list.ToArray(GetType(String)), String())
