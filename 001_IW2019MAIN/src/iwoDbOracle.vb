@@ -250,9 +250,11 @@ Public Class iwoDbOracle : Inherits iwoBaseDb
 	Private Function GetOracleArray(ByVal sql As String, ByVal colno As Integer) As String()
 		Dim cmd As System.Data.OracleClient.OracleCommand
 		Dim rdr As System.Data.OracleClient.OracleDataReader = Nothing
+		Dim conn As System.Data.OracleClient.OracleConnection = Nothing
 		Dim results As New System.Collections.ArrayList
 		Try
-			cmd = New System.Data.OracleClient.OracleCommand(sql, GetConnection)
+			conn = GetConnection()
+			cmd = New System.Data.OracleClient.OracleCommand(sql, conn)
 			rdr = cmd.ExecuteReader()
 			While rdr.Read()
 				results.Add(rdr.GetString(colno))
@@ -261,6 +263,7 @@ Public Class iwoDbOracle : Inherits iwoBaseDb
 			Throw (ex)
 		Finally
 			If rdr IsNot Nothing Then rdr.Close()
+			If conn IsNot Nothing Then conn.Dispose()
 		End Try
 		' An empty result yields Nothing, the same value the caller passes to Combo_Setup when the
 		' lookup fails.
