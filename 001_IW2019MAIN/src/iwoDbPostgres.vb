@@ -226,8 +226,8 @@ Imports System.Xml.Serialization
         Dim oCmd As Npgsql.NpgsqlCommand
         Dim oReader As Npgsql.NpgsqlDataReader = Nothing
         Dim mAL As New ArrayList
+        Dim conn As New Npgsql.NpgsqlConnection(Me.ConnectString(skipdb))
         Try
-            Dim conn As New Npgsql.NpgsqlConnection(Me.ConnectString(skipdb))
             conn.Open()
             oCmd = New Npgsql.NpgsqlCommand(sql, conn)
             oReader = oCmd.ExecuteReader()
@@ -238,6 +238,7 @@ Imports System.Xml.Serialization
             Throw ex
         Finally
             If Not oReader Is Nothing Then oReader.Close()
+            conn.Dispose()
         End Try
         ' Passing the element type makes ToArray build a String array, so the cast succeeds.
         Return CType(mAL.ToArray(GetType(String)), String())
