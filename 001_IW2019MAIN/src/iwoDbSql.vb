@@ -303,6 +303,7 @@ Public Class iwoDbSql : Inherits iwoBaseDb
             Dim rKey As RegistryKey = _
                 Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server")
             Dim instanceList As String() = CType(rKey.GetValue("InstalledInstances"), String())
+            rKey.Close()
 
             If instanceList.Length > 0 Then
                 For Each instance In instanceList
@@ -346,10 +347,11 @@ Public Class iwoDbSql : Inherits iwoBaseDb
 
         Dim rdr As SqlDataReader = Nothing
         Dim cmd As SqlCommand
+        Dim sqlcon As SqlConnection = Nothing
         Dim list As New ArrayList
 
         Try
-            Dim sqlcon As New SqlConnection(timeout & ConnectString(skipdb))
+            sqlcon = New SqlConnection(timeout & ConnectString(skipdb))
             sqlcon.Open()
             cmd = New SqlCommand(sql, sqlcon)
             If db IsNot Nothing Then cmd.Parameters.AddWithValue("@db", db)
@@ -363,6 +365,7 @@ Public Class iwoDbSql : Inherits iwoBaseDb
         Finally
             ' The reader is closed on both success and failure.
             If rdr IsNot Nothing Then rdr.Close()
+            If sqlcon IsNot Nothing Then sqlcon.Close()
         End Try
         Return CType(list.ToArray(GetType(String)), String())
     End Function
