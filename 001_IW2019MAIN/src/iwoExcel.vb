@@ -124,6 +124,7 @@ Imports Microsoft.Office.Interop
 	Friend Overrides Function DatabaseOpen() As Boolean
         If g_AddinAppExcel Is Nothing Then
             Try
+                m_XlsWB = Nothing
                 If Not FileExists(System.IO.Path.GetFullPath(OutputFile)) Then
                     m_XlsWB = g_Xls.App.Workbooks.Add
                 Else
@@ -134,10 +135,19 @@ Imports Microsoft.Office.Interop
                 ' A read-only workbook could not be saved at the end, so the run stops here.
                 If m_XlsWB.ReadOnly Then
                     m_import.Log_Message(g_Text("errExcelReadOnly", OutputFile))
+                    m_XlsWB.Close(False)
+                    m_XlsWB = Nothing
                     Return False
                 End If
             Catch ex As Exception
                 m_import.Log_Message(g_Text("errOutputFile", OutputFile) & " " & ex.Message)
+                If m_XlsWB IsNot Nothing Then
+                    Try
+                        m_XlsWB.Close(False)
+                    Catch
+                    End Try
+                    m_XlsWB = Nothing
+                End If
                 Return False
             End Try
         End If
@@ -305,7 +315,14 @@ ExitError:
             Return False
         End If
 
-        If ActionUpdate Then UpdCollectionAdd(m_ExportLineNo, rowstr)
+        If ActionUpdate Then
+            Dim fld As iwoBase_Field
+            For Each fld In m_UpdFields
+                rowstr += "X"
+                rowstr &= fld.Data
+            Next fld
+            UpdCollectionAdd(m_ExportLineNo + XlsArr_RowNo - 1, rowstr)
+        End If
         Return True
     End Function
     Friend Overrides Function RecordUpdate() As Boolean
@@ -324,6 +341,7 @@ ExitError:
         ' Err.Number test only reflects this lookup.
         v = m_UpdCollection(rowstr)
         If Err.Number = 0 Then
+            If XlsArr_RowNo > 0 Then XlsArr_copy_to_xls()
             For Each a In v
                 Call store_row(a)
                 i += 1
@@ -360,7 +378,7 @@ ExitError:
 
         ' Points the workbook name at the header row plus the written rows, e.g. =Data!$A$1:$E$9.
         ' Under On Error Resume Next, a failure here is skipped silently.
-        g_Xls.App.Names(m_OutputFile).Value = "=" & m_XlsRange.Worksheet.Name & "!" & g_Xls.App.Range(m_XlsRange.Cells(1, 1), m_XlsRange.Cells(m_ExportLineNo - 1, m_XlsTableColCount)).Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1)
+        g_Xls.App.Names(m_TableName).Value = "=" & m_XlsRange.Worksheet.Name & "!" & g_Xls.App.Range(m_XlsRange.Cells(1, 1), m_XlsRange.Cells(m_ExportLineNo - 1, m_XlsTableColCount)).Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1)
 
         g_Xls.App.ScreenUpdating = True
         g_Xls.App.Goto(g_Xls.App.Range(m_XlsRange.Cells(1, 1), m_XlsRange.Cells(m_ExportLineNo - 1, m_XlsTableColCount)), True)
