@@ -361,6 +361,9 @@ L0:
             Case iwDataClassEnum.iwDataClassDate
                 '** Date:
                 FormatField = VB6.Format(obj.Data, m_DateFormat)
+                ' A date format carries its own delimiters, such as 'yyyy-mm-dd'; the empty default
+                ' has none, so the date is quoted here.
+                If m_DateFormat = "" Then FormatField = "'" & FormatField & "'"
             ' Escape characters are doubled first, so the ones added before quotes are not doubled
             ' again. With escape "\", O'Neil\x becomes 'O\'Neil\\x'; with the default "'", O'Neil
             ' becomes 'O''Neil'.
