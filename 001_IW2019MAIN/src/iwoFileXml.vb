@@ -259,7 +259,7 @@ InsertESC:
 
         p = New PropertySpec("DateFormat", g_Text("propDateFormat"), GetType(String), _
              Category, g_Text("propDateFormatHelp"))
-        m_PropertyBag.Properties.Add(p.Combo_Setup(New String() {"", "yyyy-dd-mm hh:nn:ss", "mm/dd/yyyy", "Or enter own..."}))
+        m_PropertyBag.Properties.Add(p.Combo_Setup(New String() {"", "yyyy-mm-dd hh:nn:ss", "mm/dd/yyyy", "Or enter own..."}))
 
         p = New PropertySpec("NumericFormat", g_Text("propNumberFormat"), GetType(String), _
              Category, g_Text("propNumberFormatHelp"))
