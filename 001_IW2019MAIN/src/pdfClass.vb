@@ -73,6 +73,7 @@ Friend Class pdfClass
         End If
         If result <= 0 Then
             m_ErrorMessageDelegate.Invoke(g_Text("warnFileOpen", {filename}) & " pdfPageCount exit code=" & result)
+            pdf_CloseFile()
             Return False
         End If
         pdf_PageCount = result
@@ -84,7 +85,10 @@ Friend Class pdfClass
     Private Function pdf_LoadNextPage() As Boolean
         Dim result As Integer
         pdf_PageNo += 1
-        If pdf_PageNo > pdf_PageCount Then Return False
+        If pdf_PageNo > pdf_PageCount Then
+            pdf_CloseFile()
+            Return False
+        End If
         If Is64 Then
             result = xpdfGetPageText64(pdf_PageNo, pdf_FixedPitch, pdf_Buf, pdf_Buf.Length)
         Else
