@@ -580,6 +580,7 @@ Err_Trap:
             End If
         Next
         s = s & m_sqlUpdatePart(m_iwo.m_ExportFieldCount + i)
+        If Err_NoError Then Return False
         m_db.Execute(s, Reflection.Missing.Value)
         ' False when no row matched the key values, including when Execute raised an error and was
         ' resumed past.
@@ -652,8 +653,7 @@ Err_Trap:
         On Error GoTo Err_Trap
 
         With m_iwo.m_ExportFields(i)
-            ' DBNull and any formatting error both give the literal NULL, so a bad value is
-            ' written as Null rather than failing the row.
+            ' DBNull gives the literal NULL; a formatting error is passed on to the caller.
             If IsDBNull(.Data) Then
                 FormatExportField = "NULL"
             Else
@@ -679,6 +679,7 @@ Err_Trap:
         Exit Function
 
 Err_Trap:
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         FormatExportField = "NULL"
     End Function
 
