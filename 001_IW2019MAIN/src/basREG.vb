@@ -56,6 +56,7 @@ Module basREG
                 For Each strValName In strValue
                     ht.Add(strValName, REGKEY.GetValue(strValName))
                 Next
+                REGKEY.Close()
             End If
         Catch ex As System.Exception
         End Try
@@ -123,6 +124,7 @@ Module basREG
                 REGKEY = REGBASE.CreateSubKey(strPath)
             End If
             REG_CreateKey = REGKEY IsNot Nothing
+            If REGKEY IsNot Nothing Then REGKEY.Close()
         Catch ex As System.Exception
             REG_CreateKey = False
         End Try
@@ -140,6 +142,7 @@ Module basREG
             REGKEY = REGBASE.OpenSubKey(strPath, True)
             If Not REGKEY Is Nothing Then
                 REGKEY.DeleteValue(strValue)
+                REGKEY.Close()
             End If
         Catch ex As System.Exception
         End Try
