@@ -198,7 +198,7 @@ Partial Friend Class iwiDelim_Feeder
                             If pBuffer Is Nothing Then
                                 ' If the file ends inside an open qualifier, the fields read so
                                 ' far are still returned as a success.
-                                ReDim Preserve fld(fieldcount) ' TFS 19750
+                                ReDim Preserve fld(fieldcount)
                                 Return True
                             End If
                             fld(0) = fld(0) & vbCrLf & pBuffer
