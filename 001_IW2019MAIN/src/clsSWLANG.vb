@@ -37,16 +37,12 @@
 
 
         Dim fname As String
-        Dim tmp As String
+        Dim localeName As String
         fname = m_AppPath & "\langs\language.txt"
-        tmp = ""
-
-        Dim lcode As String = ""
-        lcode = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\International", "LocaleName", Nothing))
-        tmp = tmp & Trim(lcode)
+        localeName = Trim(CStr(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\International", "LocaleName", Nothing)))
 
 
-        fname = m_AppPath & "\" & tmp & "\language.txt"
+        fname = m_AppPath & "\" & localeName & "\language.txt"
         ' If there is no folder for this locale, the langs file is used.
         If Not System.IO.File.Exists(fname) Then fname = m_AppPath & "\langs\language.txt"
 
