@@ -309,20 +309,12 @@ ExitError:
     End Function
     Friend Overrides Function RecordInsert() As Boolean
         On Error Resume Next
-		Dim rowstr As String = Nothing
 		
         If Not XlsArr_RecordInsert() Then
             Return False
         End If
 
-        If ActionUpdate Then
-            Dim fld As iwoBase_Field
-            For Each fld In m_UpdFields
-                rowstr += "X"
-                rowstr &= fld.Data
-            Next fld
-            UpdCollectionAdd(m_ExportLineNo + XlsArr_RowNo - 1, rowstr)
-        End If
+        If ActionUpdate Then UpdCollectionAdd(m_ExportLineNo + XlsArr_RowNo - 1, UpdKey())
         Return True
     End Function
     Friend Overrides Function RecordUpdate() As Boolean
@@ -330,12 +322,8 @@ ExitError:
 		Dim i As Integer = 0
 		Dim rowstr As String = ""
         Dim v, a As Object
-        Dim fld As iwoBase_Field
 
-        For Each fld In m_UpdFields
-            rowstr += "X"
-            rowstr &= fld.Data
-        Next fld
+        rowstr = UpdKey()
         Err.Clear()
         ' The lookup raises an error when the key is absent. The error is cleared first so the
         ' Err.Number test only reflects this lookup.
@@ -413,6 +401,19 @@ ExitError:
     ''' the stored row array is extended, removed and added again. A key seen at rows 3 and 7 ends
     ''' up as {3, 7}.
     ''' </summary>
+    ''' <summary>
+    ''' The record's key in m_UpdCollection: "X" and the value of each update field, the same shape
+    ''' as TableOpen builds from the sheet's cells.
+    ''' </summary>
+    Private Function UpdKey() As String
+        On Error Resume Next
+        Dim fld As iwoBase_Field
+        UpdKey = ""
+        For Each fld In m_UpdFields
+            UpdKey += "X"
+            UpdKey &= fld.Data
+        Next fld
+    End Function
     Private Sub UpdCollectionAdd(ByRef row As Integer, ByRef keystr As String)
         On Error Resume Next
         m_UpdCollection.Add(New Object() {row}, keystr)
