@@ -158,9 +158,8 @@ Public Class OfficePdfTests
                    acc.m_TableName = "People"
                    acc.TableAction = action
                    acc.RecordAction = rec
-                   Dim m As iwModel = If(rec = iwoBase.iwRecordActionEnum.Update,
-                     NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, acc, file, "Amount:2:N", "When:3:D", "Name:1"),
-                     NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, acc, file, "Name:1", "Amount:2:N", "When:3:D"))
+                   Dim m As iwModel = NewModel(New iwiExcel With {.m_ExcelRange = "Data$"}, acc, file,
+                     If(rec = iwoBase.iwRecordActionEnum.Update, {"Amount:2:N", "When:3:D", "Name:1"}, {"Name:1", "Amount:2:N", "When:3:D"}))
                    m.Input.Fields.First(Function(x) x.Name = "Name").m_UpdateKey = True
                    Run(m)
                  End Sub
