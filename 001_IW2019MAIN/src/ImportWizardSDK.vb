@@ -229,7 +229,10 @@ Public Class ImportWizardSDK
     <DispId(260)> _
     Public Function Model_Save(ByVal fn As String) As Boolean
         On Error Resume Next
-        If m_model.ModelSave(fn) Then
+        ' Under Resume Next a call that throws in the If would run the success branch, so the
+        ' result is taken first; without a model it stays False.
+        Dim saved As Boolean = m_model.ModelSave(fn)
+        If saved Then
             ' The file name is set before the dirty flag is cleared for the same reason.
             Prop_ModelFileName = fn
             MRUFileAdd(fn)

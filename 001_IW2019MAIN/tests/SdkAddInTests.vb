@@ -57,6 +57,10 @@ Public Class SdkAddInTests
       Assert.Equal(0, sdk.Import_Run())
       Assert.Equal({"""Name"",""Qty""", """Apple"",3", """Pear"",5"}, File.ReadAllLines(Path.Combine(dir, "out.csv")))
       Assert.Contains(sdk.Import_Messages.Rows.Cast(Of DataRow), Function(r) CStr(r("Message")).Contains("START IMPORT"))
+      ' Without a model there is nothing to save.
+      Assert.True(sdk.Model_Close())
+      sdk.App_Quiet = True
+      Assert.False(sdk.Model_Save(Path.Combine(dir, "closed.iwm")))
     Finally
       IW_Quiet = False
       Environment.CurrentDirectory = cwd
