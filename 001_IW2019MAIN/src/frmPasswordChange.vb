@@ -83,6 +83,7 @@ Friend Class frmPasswordChange
 		'UPGRADE_WARNING: On Error Resume Next has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="9B7D5ADD-D8FE-4819-A36C-6DDEF2F66521"'
 		On Error Resume Next
 
+        Dim setOpen As Boolean
         With impwiz
             ' A section is checked only if one of its three boxes has text. All three empty leaves
             ' that password unchanged. A correct current password with both new boxes empty sets
@@ -98,9 +99,9 @@ Friend Class frmPasswordChange
                     setfocus(txtPwdOpen1, g_Text("frmPwdCh_ErrMatch"))
                     Exit Sub
                 End If
-                ' This is stored before the modify section is checked, so a modify error keeps the
-                ' dialog open with the open password already changed.
-                impwiz.Prop_PasswordOpen = txtPwdOpen1.Text
+                ' This is stored only after the modify section is checked too, so a modify error
+                ' keeps the dialog open with the open password unchanged.
+                setOpen = True
             End If
 
             If txtPwdModifyOld.Text <> "" Or txtPwdModify1.Text <> "" Or txtPwdModify2.Text <> "" Then
@@ -114,6 +115,7 @@ Friend Class frmPasswordChange
                 End If
                 impwiz.Prop_PasswordModify = txtPwdModify1.Text
             End If
+            If setOpen Then impwiz.Prop_PasswordOpen = txtPwdOpen1.Text
         End With
         Me.Close()
 

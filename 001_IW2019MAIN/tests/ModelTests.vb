@@ -88,6 +88,21 @@ Public Class ModelTests
       Dim sdk As New ImportWizardSDK With {.App_Quiet = True}
       Assert.Equal("Error opening file", sdk.Model_Open_errstr(fn))
       Assert.False(sdk.Model_IsLoaded)
+
+      ' The change dialog: a modify section that fails leaves the open password as it was.
+      sdk.m_model = m
+      Dim tmr As New Windows.Forms.Timer With {.Interval = 300}
+      AddHandler tmr.Tick, Sub()
+                             tmr.Stop()
+                             Dim f = Windows.Forms.Application.OpenForms.OfType(Of frmPasswordChange).First
+                             f.txtPwdOpenOld.Text = "secret" : f.txtPwdOpen1.Text = "new" : f.txtPwdOpen2.Text = "new"
+                             f.txtPwdModifyOld.Text = "wrong"
+                             f.cmdOk.PerformClick()
+                             f.cmdCancel.PerformClick()
+                           End Sub
+      tmr.Start()
+      sdk.Dialog_PasswordChange()
+      Assert.Equal("secret", sdk.Prop_PasswordOpen)
     Finally
       IW_Quiet = False
       File.Delete(fn)
