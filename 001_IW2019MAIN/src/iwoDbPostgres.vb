@@ -75,12 +75,12 @@ Imports System.Xml.Serialization
     End Sub
 
     ''' <summary>
-    ''' Types not listed, including unknown ones, become VARCHAR(255). DATE stores no time of day.
+    ''' Types not listed, including unknown ones, become VARCHAR(255).
     ''' </summary>
     Protected Overrides Function FieldDataType(ByVal fld As iwiBase_Field) As String
         Select Case fld.m_DataType
             Case "Memo" : Return "TEXT"
-            Case "DateTime" : Return "DATE"
+            Case "DateTime" : Return "TIMESTAMP"
             Case "Double" : Return "FLOAT"
             Case "Long" : Return "INT"
         End Select

@@ -12,11 +12,12 @@ Public Class DatabaseOutputTests
   Private Const PgOdbc As String = "DRIVER={PostgreSQL Unicode};Server=127.0.0.1;Uid=iwtest;Pwd=iwtest;Database=iwtest;"
 
   ''' <summary>
-  ''' Imports the lines ("id,name,amount") into the output with the program's delimited input: a
-  ''' Record marker on lines starting with a digit, the id as update key. Returns the messages.
+  ''' Imports the lines ("id,name,amount", or a date and time third) into the output with the
+  ''' program's delimited input: a Record marker on lines starting with a digit, the id as update
+  ''' key. Returns the messages.
   ''' </summary>
   Private Shared Function RunImport(output As iwoBase, lines As String, tableAction As iwoBase.iwTableActionEnum,
-                                    Optional rec As iwoBase.iwRecordActionEnum = iwoBase.iwRecordActionEnum.Insert) As String
+                                    Optional rec As iwoBase.iwRecordActionEnum = iwoBase.iwRecordActionEnum.Insert, Optional thirdType As String = "Double") As String
     Dim fn As String = Path.GetTempFileName()
     File.WriteAllText(fn, lines)
     Dim inp As New iwiDelim
@@ -26,7 +27,7 @@ Public Class DatabaseOutputTests
     mrk.MarkerString = "#"
     mrk.Type_FR = "Record"
     Dim names() As String = {"Id", "Name", "Amount"}
-    Dim types() As String = {"Long", "Text", "Double"}
+    Dim types() As String = {"Long", "Text", thirdType}
     For i As Integer = 0 To 2
       Dim fld As iwiBase_Field = Nothing
       inp.Field_Add(fld)
@@ -35,6 +36,7 @@ Public Class DatabaseOutputTests
       fld.ColumnNumber = i + 1
       fld.m_UpdateKey = (i = 0)
       If i <> 1 Then fld.m_ConvType = iwiBase_Field.ConvTypeEnum.Numeric
+      If types(i) = "DateTime" Then fld.m_ConvType = iwiBase_Field.ConvTypeEnum.Date : fld.m_ConvDateFormat = "YMDHNS"
     Next
     Dim m As New iwModel
     m.Input = inp
@@ -133,6 +135,10 @@ Public Class DatabaseOutputTests
     o.SetDefaults("t_pg")
     o.m_Username = "iwtest" : o.m_Password = "iwtest" : o.m_Database = "iwtest"
     ImportActions(o, PgOdbc, "t_pg")
+    ' A new table's DateTime column keeps the time of day.
+    o.m_TableName = "t_pg_date"
+    Dim log As String = RunImport(o, "1,Alice,2024-03-01 13:45:10" & vbLf, iwoBase.iwTableActionEnum.Drop, thirdType:="DateTime")
+    Assert.True("1,Alice,03/01/2024 13:45:10;" = Rows(PgOdbc, "t_pg_date"), log & vbLf & Rows(PgOdbc, "t_pg_date"))
   End Sub
 
   <Fact>
