@@ -153,8 +153,9 @@ Partial Friend Class iwiBaseMrk_Import
             '*
             m_FeederLineNo = 0
             Do While Not m_Feeder.m_Buf.GetField_LoadNewData(m_FeederLineNo, 0) Is Nothing
-                '*
-                System.Windows.Forms.Application.DoEvents()
+                ' Messages are pumped only on a foreground thread: from the preview's background
+                ' worker, DoEvents can deadlock with the window's own thread and hang the preview.
+                If Not System.Threading.Thread.CurrentThread.IsBackground Then System.Windows.Forms.Application.DoEvents()
                 If Not m_ImportRunning Then Exit While
                 impvar_Line = m_Feeder.m_Buf(m_FeederLineNo)
                 '*
