@@ -63,12 +63,14 @@ Friend Class frmImportPreview
         If Not m_Import Is Nothing Then
             m_Import.ImportClose()
         End If
+        ' Once the import is closed the worker ends after the current row; it is waited for, so it
+        ' never uses m_Import or dt after they are cleared.
+        If m_thread IsNot Nothing Then m_thread.Join()
         m_Import = Nothing
         m_Model = Nothing
 
         dt = Nothing
-        ' The worker loop exits by itself once m_Import is Nothing; Abort stops it if it is still
-        ' inside a fetch.
+        ' The worker has ended by now, so Abort finds nothing left to stop.
         If m_thread IsNot Nothing Then
             m_thread.Abort()
         End If
@@ -285,7 +287,10 @@ Friend Class frmImportPreview
     Private Sub DataGridView1_CellValueNeeded(ByVal sender As System.Object, ByVal e As DataGridViewCellValueEventArgs)
 
         Try
-            e.Value = dt.Rows(e.RowIndex).Item(e.ColumnIndex)
+            ' The worker adds rows under the same lock, so a row is never read while one is added.
+            SyncLock dt.Rows.SyncRoot
+                e.Value = dt.Rows(e.RowIndex).Item(e.ColumnIndex)
+            End SyncLock
         Catch ex As Exception
             g_MsgBx(ex.Message, MsgBoxStyle.OkOnly)
         End Try
@@ -302,13 +307,16 @@ Friend Class frmImportPreview
 
             'Copy data 
             If Not m_Import Is Nothing AndAlso Not m_Import.m_Messages Is Nothing AndAlso Not Me.m_dt_messages Is Nothing Then
-                Sourcerowlastmax = m_Import.m_Messages.Rows.Count 'Just do the added rows
-                Destrowlastmax = m_dt_messages.Rows.Count 'Just do the added rows
-                ' Only rows beyond the copy's count are imported, so the source table is assumed
-                ' to be append-only.
-                For Rowno = Destrowlastmax To Sourcerowlastmax - 1
-                    m_dt_messages.ImportRow(m_Import.m_Messages.Rows(Rowno))
-                Next
+                ' Log_Message adds rows on the worker under the same lock.
+                SyncLock m_Import.m_Messages.Rows.SyncRoot
+                    Sourcerowlastmax = m_Import.m_Messages.Rows.Count 'Just do the added rows
+                    Destrowlastmax = m_dt_messages.Rows.Count 'Just do the added rows
+                    ' Only rows beyond the copy's count are imported, so the source table is assumed
+                    ' to be append-only.
+                    For Rowno = Destrowlastmax To Sourcerowlastmax - 1
+                        m_dt_messages.ImportRow(m_Import.m_Messages.Rows(Rowno))
+                    Next
+                End SyncLock
             End If
 
         Catch ex As Exception
@@ -388,7 +396,9 @@ Friend Class frmImportPreview
                 For c = 0 To m_Import_datafieldmax
                     vals(c + 1) = m_Import.DataFields(c).Data
                 Next
-                Me.dt.Rows.Add(vals)
+                SyncLock Me.dt.Rows.SyncRoot
+                    Me.dt.Rows.Add(vals)
+                End SyncLock
                 m_Import_rowno = m_Import_rowno + 1
                 ' The preview stops after adding row 10,000,000 and logs why.
                 If m_Import_rowno > 10000000 Then
