@@ -138,7 +138,8 @@ Public Class DatabaseOutputTests
     ' A new table's DateTime column keeps the time of day.
     o.m_TableName = "t_pg_date"
     Dim log As String = RunImport(o, "1,Alice,2024-03-01 13:45:10" & vbLf, iwoBase.iwTableActionEnum.Drop, thirdType:="DateTime")
-    Assert.True("1,Alice,03/01/2024 13:45:10;" = Rows(PgOdbc, "t_pg_date"), log & vbLf & Rows(PgOdbc, "t_pg_date"))
+    Dim stored As String = Rows(PgOdbc, "t_pg_date")
+    Assert.True("1,Alice,03/01/2024 13:45:10;" = stored, log & vbLf & stored)
   End Sub
 
   <Fact>
